@@ -1,0 +1,17 @@
+#Region " Option(s), Imports "
+
+	Option Strict On
+	Option Explicit On
+
+	Imports System.Drawing.Color
+
+#End Region
+
+Partial Public Class StammbVergl
+    Inherits System.Windows.Forms.Form
+
+#Region " Vom Compiler generierter Code "  '===========================================Codegeneriert
+
+#End Region
+
+End Class
