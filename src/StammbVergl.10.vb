@@ -396,7 +396,7 @@ Partial Public Class StammbVergl
     'die Teil-Integers des Datums lösen
     ' - in: Datumsstring (irgendein Format)
     ' - out: Integer-Array (3 Eintraege)
-    Public Function DatumZerlegen(ByVal zeichen As String) As Integer()
+    Public Shared Function DatumZerlegen(ByVal zeichen As String) As Integer()
         ' Returns {day, month, year}; a part that is missing or not understood stays 0. "1850"
         ' gives {0,0,1850}, "MAR 1850" gives {0,3,1850} and "12 MAR 1850" gives {12,3,1850}.
         Dim lfd As Integer

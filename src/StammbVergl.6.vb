@@ -240,7 +240,7 @@ Partial Public Class StammbVergl
         Syntaxis(Elementanzahl) = "-- NOTE"
         Elementanzahl = Elementanzahl + 1
         Dim SBElemMitEinrueck As _
-            New StammbZubeh.StammbVglAnzElem(Einrueck, Element, Syntaxis)
+            New StammbVglAnzElem(Einrueck, Element, Syntaxis)
         SBElemMitEinrueck.ShowDialog()
     End Sub
 
