@@ -26,7 +26,7 @@ Public Class StartTests
     Public Sub GeburtstagslisteNachMonatUndTag()
         Dim f As StammbAusg = Ausgabe(Ordner(), verarbeiten:=False)
         Dim zeilen() As String = ListenText(Sub() f.mnuGebListe.PerformClick()).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
-        Assert.Equal({"Becker, Thomas", "Becker, Anna", "Becker, Hans", "Becker, Greta", "Wagner, Ursula"},
+        Assert.Equal({"Becker, Thomas", "Becker, Anna", "Becker, Hans", "Becker, Greta", "Jäger, Ursula"},
                      zeilen.Select(Function(z) z.Substring(16)).ToArray())
         Assert.StartsWith("9 JAN 1965", zeilen(0))
         f.Close()
