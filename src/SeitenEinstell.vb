@@ -54,7 +54,15 @@ Public Class SeitenEinstell
         Dim colWidth As Integer
 
         If upSchrift.Value = 0 Then Exit Sub
-        grafObj = PrintDocument1.PrinterSettings.CreateMeasurementGraphics
+        ' Without a printer that gives a measurement Graphics (Mono does not implement the call)
+        ' the character is measured in the printer's unit, hundredths of an inch, as Bounds is.
+        Try
+            grafObj = PrintDocument1.PrinterSettings.CreateMeasurementGraphics
+        Catch ex As Exception
+            grafObj = Graphics.FromImage(New Bitmap(1, 1))
+            grafObj.PageUnit = GraphicsUnit.Inch
+            grafObj.PageScale = 0.01F
+        End Try
 
         Dim f1 As New System.Drawing.Font("Courier New", upSchrift.Value)
         stringSize = grafObj.MeasureString("T", f1)

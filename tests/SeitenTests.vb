@@ -1,0 +1,32 @@
+Public Class SeitenTests
+
+    <Fact>
+    Public Sub SeitenweiseSpeichernMitSeitenumbruechen()
+        Dim ordner As String = TestHilfe.Ordner()
+        Dim f As StammbAusg = Ausgabe(ordner)
+        f.rdSeitweise.Checked = True
+        Dim zeilen, zeichen As Decimal
+        Dim titel As List(Of String) = Dialoge(Sub() f.btnSpeichern.PerformClick(),
+            Sub(d)
+                Dim s As SeitenEinstell = CType(d, SeitenEinstell)
+                zeilen = s.upSLaenge.Value
+                zeichen = s.upZLaenge.Value
+                ' pages of 15 lines, so the tree needs several
+                s.upSLaenge.Value = 15
+                ' the sheet preview, painted meanwhile, divides the tree into pages
+                For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(50) : Next
+                s.btnOK.PerformClick()
+            End Sub)
+        Assert.Equal({"Seiten-Einstellungen"}, titel)
+        ' a page of 627 x 969 hundredths of an inch less the margins, in Courier New of the preview's size
+        Assert.InRange(zeilen, 40, 90)
+        Assert.InRange(zeichen, 50, 120)
+        Dim rtf As String = File.ReadAllText(Path.Combine(ordner, "Baum.rtf"), System.Text.Encoding.Default)
+        Assert.StartsWith("{\rtf1\ansi", rtf)
+        Assert.True(rtf.Split({"\page"}, StringSplitOptions.None).Length > 2)
+        Assert.Contains("Thomas", rtf)
+        Assert.Contains("Stammbaum erstellt am " & CStr(Today), rtf)
+        f.Close()
+    End Sub
+
+End Class
