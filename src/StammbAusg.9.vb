@@ -21,7 +21,7 @@ Partial Public Class StammbAusg
         Dim sw As StreamWriter
         Dim ascii As Boolean = mnuAscii.Checked
         If ascii Then
-            sw = New StreamWriter(tbRtfDatei.Text, False)
+            sw = New StreamWriter(tbRtfDatei.Text, False, System.Text.Encoding.Default)
         Else
             ' Unicode
             sw = New StreamWriter(tbRtfDatei.Text, False, _

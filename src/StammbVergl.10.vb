@@ -690,7 +690,7 @@ Partial Public Class StammbVergl
         ' Unterschiede returns triples (label, value file 1, value file 2), hence Step 3.
         For i1 = 0 To unt.Length - 1 Step 3
             'Zahlenreste beim Gebdatum unterdrücken:
-            If unt(i1) <> "Geb-datum" Then
+            If unt(i1) <> "Geb-Datum" Then
                 ' The birth date is left out here because AusgName already shows it in the header.
                 AusgEinzUntersch(unt(i1), unt(i1 + 1), unt(i1 + 2))
             End If

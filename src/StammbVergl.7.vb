@@ -421,8 +421,8 @@ Partial Public Class StammbVergl : Inherits Form
                 If zeile.StartsWith("2 TYPE ") Then AktU(uninder, New person, famid, akt, UnterAkt.Typ, zeile, 7, schlDetail)
                 If zeile.StartsWith("2 NOTE ") Then AktU(uninder, New person, famid, akt, UnterAkt.Notiz, zeile, 7, schlDetail)
 
-                If zeile.StartsWith("2 _FREL ") Then AktF(uninder, famid.frel, zeile, 8, schlDetail, max1, lesmodus)
-                If zeile.StartsWith("2 _MREL ") Then AktF(uninder, famid.mrel, zeile, 8, schlDetail, max1, lesmodus)
+                If zeile.StartsWith("2 _FREL ") Then AktF(uninder, famid.frel, zeile, 8, schlDetail, max1 - 1, lesmodus)
+                If zeile.StartsWith("2 _MREL ") Then AktF(uninder, famid.mrel, zeile, 8, schlDetail, max1 - 1, lesmodus)
 
                 If zeile.StartsWith("1 SOUR ") Then AktA(uninder, famid.quel, zeile, 7, lesmodus)
                 If zeile.StartsWith("1 NOTE ") Then AktF(uninder, famid.notizen, zeile, 7, schlDetail, max2, lesmodus) : max2 += 1

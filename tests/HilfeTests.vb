@@ -74,8 +74,8 @@ Public Class HilfeTests
         Dim muster() As String = File.ReadAllLines(zuord, System.Text.Encoding.Default)
         Assert.Contains(CStr(Today), muster(0))
         Assert.DoesNotContain(muster, Function(z) z.StartsWith("*"))
-        ' two pairs that differ in first name and birth date
-        File.AppendAllText(zuord, "*Becker*Greta*1 JUN 1941*Becker*Grete*1 JUN 1941*" & vbCrLf &
+        ' two pairs that differ in surname and in birth date
+        File.AppendAllText(zuord, "*Schmidt*Maria*5 JUL 1884*Schmitt*Maria*5 JUL 1884*" & vbCrLf &
                            "*Becker*Anna*2 FEB 1911*Becker*Anna*2 FEB 1912*" & vbCrLf, System.Text.Encoding.Default)
         Dialoge(Sub() f.btnFixZuord.PerformClick())
         Assert.Equal("2", f.tbAnzZP.Text)

@@ -58,6 +58,11 @@ Public Module TestHilfe
         Next
     End Sub
 
+    ''' <summary>The text of a message box (Mono's MessageBoxForm keeps it in msgbox_text).</summary>
+    Public Function Meldungstext(ByVal f As Form) As String
+        Return CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+    End Function
+
     ''' <summary>StammbAusg shown, with file read in and (verarbeiten) the tree processed.</summary>
     Public Function Ausgabe(ByVal ordner As String, Optional ByVal datei As String = "Beispiel1.ged",
                             Optional ByVal verarbeiten As Boolean = True) As StammbAusg
@@ -65,14 +70,20 @@ Public Module TestHilfe
         f.Show()
         f.tbGedDatei.Text = Path.Combine(ordner, datei)
         f.tbRtfDatei.Text = Path.Combine(ordner, "Baum.rtf")
-        f.btnEinlesen.PerformClick()
-        If verarbeiten Then f.btnStart.PerformClick()
+        Dialoge(Sub() f.btnEinlesen.PerformClick())
+        If verarbeiten Then Dialoge(Sub() f.btnStart.PerformClick())
         Return f
     End Function
 
     ''' <summary>StammbVergl shown, with both files read in.</summary>
     Public Function Vergleich(ByVal ordner As String, Optional ByVal datei1 As String = "Beispiel1.ged",
                               Optional ByVal datei2 As String = "Beispiel2.ged") As StammbVergl
+        ' Sub Main shows StammbAusg first, which sets its shared AuswahlPersonen
+        If StammbAusg.AuswahlPersonen Is Nothing Then
+            Dim a As New StammbAusg
+            a.Show()
+            a.Close()
+        End If
         Dim f As New StammbVergl
         f.Show()
         f.tbGedDatei1.Text = Path.Combine(ordner, datei1)
@@ -80,7 +91,7 @@ Public Module TestHilfe
         f.tbDiffDatei.Text = Path.Combine(ordner, "Unterschiede.txt")
         f.tbDiffGed.Text = Path.Combine(ordner, "Unterschiede.ged")
         f.tbFixZuord.Text = ""
-        f.btnEinlesen.PerformClick()
+        Dialoge(Sub() f.btnEinlesen.PerformClick())
         Return f
     End Function
 
