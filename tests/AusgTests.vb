@@ -63,13 +63,7 @@ Public Class AusgTests
     <Fact>
     Public Sub BegrenzungEndetBeimPartner()
         Dim f As StammbAusg = Ausgabe(Ordner(), "Vettern.ged", verarbeiten:=False)
-        Dialoge(Sub() f.mnuBegrenz.PerformClick(),
-            Sub(d)
-                Dim b As StammbAusgBegrenz = CType(d, StammbAusgBegrenz)
-                b.cbPartSch.SelectedItem = "Roth, Peter oo Kurz, Inge"
-                b.btnZufueg.PerformClick()
-                b.btnOK.PerformClick()
-            End Sub)
+        Begrenzen(f, "Roth, Peter oo Kurz, Inge")
         Assert.True(f.mnuBegrenz.Checked)
         Dim meldung As String = Nothing
         Dialoge(Sub() f.btnStart.PerformClick(), Sub(m) meldung = Meldungstext(m))

@@ -75,6 +75,17 @@ Public Module TestHilfe
         Return f
     End Function
 
+    ''' <summary>Sonderfunktionen "Begrenzung für Teilbaum": the couple paar is added and confirmed.</summary>
+    Public Sub Begrenzen(ByVal f As StammbAusg, ByVal paar As String)
+        Dialoge(Sub() f.mnuBegrenz.PerformClick(),
+            Sub(d)
+                Dim b As StammbAusgBegrenz = CType(d, StammbAusgBegrenz)
+                b.cbPartSch.SelectedItem = paar
+                b.btnZufueg.PerformClick()
+                b.btnOK.PerformClick()
+            End Sub)
+    End Sub
+
     ''' <summary>StammbVergl shown, with both files read in.</summary>
     Public Function Vergleich(ByVal ordner As String, Optional ByVal datei1 As String = "Beispiel1.ged",
                               Optional ByVal datei2 As String = "Beispiel2.ged") As StammbVergl

@@ -159,13 +159,7 @@ Public Class VerglTests
     Public Sub TeilstammbaumAlsListeUndGedcom()
         Dim ordner As String = TestHilfe.Ordner()
         Dim a As StammbAusg = Ausgabe(ordner, "Vettern.ged", verarbeiten:=False)
-        Dialoge(Sub() a.mnuBegrenz.PerformClick(),
-            Sub(d)
-                Dim b As StammbAusgBegrenz = CType(d, StammbAusgBegrenz)
-                b.cbPartSch.SelectedItem = "Roth, Peter oo Kurz, Inge"
-                b.btnZufueg.PerformClick()
-                b.btnOK.PerformClick()
-            End Sub)
+        Begrenzen(a, "Roth, Peter oo Kurz, Inge")
         Dialoge(Sub() a.btnStart.PerformClick())
         a.Close()
         Dim f As StammbVergl = Vergleich(ordner, "Vettern.ged", "Vettern.ged")
