@@ -12,9 +12,14 @@ Public Class SeitenTests
                 zeilen = s.upSLaenge.Value
                 zeichen = s.upZLaenge.Value
                 ' pages of 15 lines, so the tree needs several
+                Dim vorher(,) As Integer = s.seitTeil
                 s.upSLaenge.Value = 15
-                ' the sheet preview, painted meanwhile, divides the tree into pages
-                For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(50) : Next
+                ' the sheet preview, painted anew, divides the tree into pages
+                For i As Integer = 1 To 100
+                    Application.DoEvents()
+                    If s.seitTeil IsNot Nothing AndAlso s.seitTeil IsNot vorher Then Exit For
+                    Threading.Thread.Sleep(50)
+                Next
                 s.btnOK.PerformClick()
             End Sub)
         Assert.Equal({"Seiten-Einstellungen"}, titel)
