@@ -21,7 +21,7 @@ Public Class AusgTests
     <Fact>
     Public Sub VerarbeitetePersonen()
         Dim f As StammbAusg = Ausgabe(Ordner())
-        Dim zeilen() As String = ListenText(Sub() f.mnuVerarbPers.PerformClick()).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim zeilen() As String = ListenZeilen(Sub() f.mnuVerarbPers.PerformClick())
         Assert.Equal(9, zeilen.Length)
         Assert.Contains("8 - Jäger, Ursula, 11 OCT 1940", zeilen)
         f.Close()

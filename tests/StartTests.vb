@@ -25,7 +25,7 @@ Public Class StartTests
     <Fact>
     Public Sub GeburtstagslisteNachMonatUndTag()
         Dim f As StammbAusg = Ausgabe(Ordner(), verarbeiten:=False)
-        Dim zeilen() As String = ListenText(Sub() f.mnuGebListe.PerformClick()).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim zeilen() As String = ListenZeilen(Sub() f.mnuGebListe.PerformClick())
         Assert.Equal({"Becker, Thomas", "Becker, Anna", "Becker, Hans", "Becker, Greta", "Jäger, Ursula"},
                      zeilen.Select(Function(z) z.Substring(16)).ToArray())
         Assert.StartsWith("9 JAN 1965", zeilen(0))
@@ -35,13 +35,13 @@ Public Class StartTests
     <Fact>
     Public Sub DatumslistenNachDatum()
         Dim f As StammbAusg = Ausgabe(Ordner(), verarbeiten:=False)
-        Dim geb As String = ListenText(Sub() f.mnuGebDatum.PerformClick())
-        Dim tod As String = ListenText(Sub() f.mnuTodDatum.PerformClick())
+        Dim geb() As String = ListenZeilen(Sub() f.mnuGebDatum.PerformClick())
+        Dim tod() As String = ListenZeilen(Sub() f.mnuTodDatum.PerformClick())
         Assert.Equal({"Johann", "Maria", "Karl", "Anna", "Elisabeth", "Hans", "Ursula", "Greta", "Thomas"},
-                     geb.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(z) z.Split(" "c).Last()).ToArray())
+                     geb.Select(Function(z) z.Split(" "c).Last()).ToArray())
         Assert.Equal({"Johann", "Maria", "Karl", "Elisabeth"},
-                     tod.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(z) z.Split(" "c).Last()).ToArray())
-        Assert.Contains("3 JAN 1950", tod)
+                     tod.Select(Function(z) z.Split(" "c).Last()).ToArray())
+        Assert.Contains(tod, Function(z) z.Contains("3 JAN 1950"))
         f.Close()
     End Sub
 
@@ -51,8 +51,7 @@ Public Class StartTests
         Assert.Equal(9, f.liste1.Items.Count)
         Assert.Equal(10, f.liste2.Items.Count)
         Assert.True(f.btnPersZuord.Enabled)
-        Dim text As String = ListenText(Sub() f.mnuGebListe.PerformClick())
-        Assert.StartsWith("9 JAN 1965      Becker, Thomas", text)
+        Assert.StartsWith("9 JAN 1965      Becker, Thomas", ListenZeilen(Sub() f.mnuGebListe.PerformClick())(0))
         f.Close()
     End Sub
 

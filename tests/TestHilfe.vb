@@ -11,7 +11,7 @@ Public Module TestHilfe
         Dim quelle As String = AppDomain.CurrentDomain.BaseDirectory
         Dim ziel As String = Path.Combine(Path.GetTempPath(), "StammbTest" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(ziel)
-        For Each datei As String In Directory.GetFiles(quelle, "*.ged").Concat(Directory.GetFiles(quelle, "*.txt"))
+        For Each datei As String In Directory.GetFiles(quelle, "*.ged")
             File.Copy(datei, Path.Combine(ziel, Path.GetFileName(datei)))
         Next
         Return ziel
@@ -106,11 +106,11 @@ Public Module TestHilfe
         Return f
     End Function
 
-    ''' <summary>The text box contents of the list window that ausloesen opens.</summary>
-    Public Function ListenText(ByVal ausloesen As Action) As String
+    ''' <summary>The lines in the text box of the list window that ausloesen opens.</summary>
+    Public Function ListenZeilen(ByVal ausloesen As Action) As String()
         Dim text As String = Nothing
         Dialoge(ausloesen, Sub(f) text = f.Controls.OfType(Of TextBox)().First().Text)
-        Return text
+        Return text.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
 End Module

@@ -113,7 +113,7 @@ Public Class VerglTests
     <Fact>
     Public Sub EhedatumPruefen()
         Dim f As StammbVergl = Vergleich(Ordner())
-        Dim keine, hochzeit As String() 
+        Dim keine, hochzeit As String()
         Dialoge(Sub() f.mnuEhedatum.PerformClick(),
             Sub(d)
                 Dim e As EheHochz = CType(d, EheHochz)
