@@ -23,7 +23,7 @@ Partial Public Class GebListe
     End Sub
 
     Protected Sub ZeileZufuegen(ByVal schluessel As String, ByVal datum As String, ByVal famname As String, ByVal vorname As String)
-        zeilen.Add(schluessel & vbTab & Trim(datum).PadRight(16) & Trim(famname) & ", " & Trim(vorname))
+        zeilen.Add(schluessel & vbTab & (Trim(datum) & " ").PadRight(16) & Trim(famname) & ", " & Trim(vorname))
     End Sub
 
     Public Sub Sortieren()

@@ -443,7 +443,7 @@ Partial Public Class StammbVergl
             If v < 0 Then
                 Return gesdat
             End If
-            vdat = zeichen.Substring(5, 2)
+            vdat = zeichen.Substring(4, v - 4).Trim()
         End If
 
         trenner(0) = " "c
@@ -667,8 +667,8 @@ Partial Public Class StammbVergl
     ' - Unterdrückung, falls identische Daten
     ' - Ausgabe Personen-Kopfdaten
     Public Sub AusgUSchiedP(ByVal p1 As person, ByVal p2 As person)
-        ' Prints nothing when datStru finds both equal. Otherwise it prints a blank line, the name
-        ' header and one block per differing field.
+        ' Prints nothing when SindGleichP finds both equal. Otherwise it prints a blank line, the
+        ' name header and one block per differing field.
         Dim tds1 As datStru
         Dim tds2 As datStru
         Dim unt() As String
@@ -677,7 +677,7 @@ Partial Public Class StammbVergl
         tds1 = New datStru(p1, New familie())
         tds2 = New datStru(p2, New familie())
 
-        If tds1.SindGleich(tds2) Then
+        If SindGleichP(p1, p2) Then
             'keine Unterschiede:
             Exit Sub
         End If
@@ -792,6 +792,15 @@ Partial Public Class StammbVergl
         Dim tds1 As datStru
         Dim tds2 As datStru
 
+        ' Partners and children are positions in each file's own person list. As in AusgUSchiedF,
+        ' the children are compared through the person pairs, and datStru gets neither.
+        If Not SindGleichKi(f1.kinder, f1.mrel, f1.frel, f2.kinder, f2.mrel, f2.frel) Then Return False
+        f1.kinder = New Integer(-1) {}
+        f2.kinder = New Integer(-1) {}
+        f1.part1 = 0
+        f1.part2 = 0
+        f2.part1 = 0
+        f2.part2 = 0
         tds1 = New datStru(personen1(0), f1)
         tds2 = New datStru(personen2(0), f2)
 

@@ -43,6 +43,10 @@ Public Class StartTests
                      tod.Select(Function(z) z.Split(" "c).Last()).ToArray())
         Assert.Contains(tod, Function(z) z.Contains("3 JAN 1950"))
         f.Close()
+        ' a range sorts by its first year, and a long date keeps a space before the name
+        f = Ausgabe(Ordner(), "Doppelt.ged", verarbeiten:=False)
+        Assert.Equal("BET 1880 AND 1885 Roth, Ida", ListenZeilen(Sub() f.mnuGebDatum.PerformClick())(1))
+        f.Close()
     End Sub
 
     <Fact>

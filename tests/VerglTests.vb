@@ -45,6 +45,24 @@ Public Class VerglTests
         Assert.Equal({"Becker, Sabine / 28 FEB 1968"}, f.liste2.Items.Cast(Of String)().ToArray())
         f.btnFamZuord.PerformClick()
         Assert.Equal("3", f.tbAnzZF.Text)
+        ' a pair that differs only in the spelling of the name is named in part 3
+        f.btnSpeichern.PerformClick()
+        Dim text As String = File.ReadAllText(f.tbDiffDatei.Text, System.Text.Encoding.Default)
+        Dim teil3 As String = Teil(text, "3. Teil", "4. Teil")
+        Assert.Contains("Schmidt Maria", teil3)
+        Assert.Contains("Schmitt Maria", teil3)
+        ' only F3, with the added child Sabine, differs: in part 6 and in the GEDCOM of file 1
+        Assert.Contains("Sabine", Teil(text, "6. Teil", "Ende des Vergleiches"))
+        Assert.DoesNotContain("Johann", Teil(text, "6. Teil", "Ende des Vergleiches"))
+        Dialoge(Sub() f.btnSpeiGed.PerformClick(),
+            Sub(d)
+                CType(d, StammbVglUmf).radErsteFam.Checked = True
+                CType(d, StammbVglUmf).btnOK.PerformClick()
+            End Sub)
+        Dim ged As String = File.ReadAllText(f.tbDiffGed.Text, System.Text.Encoding.Default)
+        Assert.Single(System.Text.RegularExpressions.Regex.Matches(ged, "@ FAM"))
+        Assert.Contains("1 NAME Hans /Becker/", ged)
+        Assert.DoesNotContain("Johann", ged)
         f.Close()
     End Sub
 
