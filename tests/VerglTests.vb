@@ -52,8 +52,9 @@ Public Class VerglTests
         Assert.Contains("Schmidt Maria", teil3)
         Assert.Contains("Schmitt Maria", teil3)
         ' only F3, with the added child Sabine, differs: in part 6 and in the GEDCOM of file 1
-        Assert.Contains("Sabine", Teil(text, "6. Teil", "Ende des Vergleiches"))
-        Assert.DoesNotContain("Johann", Teil(text, "6. Teil", "Ende des Vergleiches"))
+        Dim teil6 As String = Teil(text, "6. Teil", "Ende des Vergleiches")
+        Assert.Contains("Sabine", teil6)
+        Assert.DoesNotContain("Johann", teil6)
         Dialoge(Sub() f.btnSpeiGed.PerformClick(),
             Sub(d)
                 CType(d, StammbVglUmf).radErsteFam.Checked = True
