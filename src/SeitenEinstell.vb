@@ -27,7 +27,8 @@ Public Class SeitenEinstell
         ' closes the dialog with Cancel.
         btnCancel.Location = New Point(0, -30)
         upRandVert_ValueChanged(sender, e)
-        btnUebern_Click(sender, e)
+        ' A suggestion outside the up-down ranges disables the button and is not taken over.
+        If btnUebern.Enabled Then btnUebern_Click(sender, e)
 
     End Sub
 
@@ -66,6 +67,8 @@ Public Class SeitenEinstell
 
         Dim f1 As New System.Drawing.Font("Courier New", upSchrift.Value)
         stringSize = grafObj.MeasureString("T", f1)
+        f1.Dispose()
+        grafObj.Dispose()
 
         btnUebern.Enabled = True
 
@@ -395,6 +398,8 @@ Public Class SeitenEinstell
 
             Next
         Next
+        brush.Dispose() : brush2.Dispose() : font0.Dispose()
+        penschrittLange.Dispose() : pengroessenLinie.Dispose() : grafObj.Dispose()
 
     End Sub
 

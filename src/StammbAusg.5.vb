@@ -331,7 +331,7 @@ Partial Public Class StammbAusg
 
         zeile = gedFile.ReadLine
 
-        While Not (zeile = Nothing)
+        While zeile IsNot Nothing
             zeile = zeile.Trim
             zeilenlaenge = zeile.Length
 
@@ -486,6 +486,7 @@ Partial Public Class StammbAusg
             zeile = gedFile.ReadLine()
 
         End While
+        gedFile.Close()
 
         ' Only the counting pass resizes. prs gets one slot more than there are persons because
         ' index 0 is not used. If a number was unusable, nothing is resized and the caller gets
@@ -651,6 +652,13 @@ Partial Public Class StammbAusg
                 End If
             Next kind
         Next famx
+
+        ' A person in no family is not checked above. Without a NAME line it gets blanks, as an
+        ' empty NAME line does, so that the layout and the lists can read its name.
+        For pnr = 1 To anzPers
+            If prs(pnr).famname Is Nothing Then prs(pnr).famname = " "
+            If prs(pnr).vorname Is Nothing Then prs(pnr).vorname = " "
+        Next pnr
 
         ' ------------------------------------------------------------------
         '   2. Prüfung:   widersprüchliche od. doppelte Partnerschaften
@@ -1010,8 +1018,8 @@ Partial Public Class StammbAusg
         Dim fehler As Boolean
         Dim GibtZurueck As Integer
 
-        ' More than five characters, or a failed IsNumerisch, gives 0. Otherwise Val reads the
-        ' leading digits: "12" gives 12, and text without leading digits gives 0.
+        ' More than five characters, or text that is no number, gives 0. Otherwise Val reads the
+        ' number: "12" gives 12.
         If Len(indi) > 5 Then fehler = True
         If Not IsNumerisch(indi) Then fehler = True
         If Not fehler Then GibtZurueck = CInt(Val(indi))
@@ -1052,10 +1060,10 @@ Partial Public Class StammbAusg
         Dim laeng As Integer
 
         IsNumerisch = True
-        ' Val returns 0 for text it cannot read, so False only comes back when Val's result does
-        ' not fit an Integer.
+        ' CInt throws for text that is no number, such as "12a", and for values beyond the
+        ' Integer range.
         Try
-            laeng = CInt(Val(UebText))
+            laeng = CInt(UebText)
         Catch synex As Exception
             IsNumerisch = False
         End Try

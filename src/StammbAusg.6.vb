@@ -429,7 +429,7 @@ Partial Public Class StammbAusg
             For dim2ind = endPos To dim2 + famPos - 1 Step -1
                 verwSchaft(dim1ind, dim2ind, dim3) = verwSchaft(dim1ind, dim2ind - 1, dim3)
             Next
-            verwSchaft(dim1ind, famPos - 2, dim3) = 0
+            verwSchaft(dim1ind, dim2 + famPos - 2, dim3) = 0
         Next
 
         For dim1ind = 0 To bearbPers.Length - 1
@@ -627,8 +627,8 @@ Partial Public Class StammbAusg
                     partSchaft(ind2, 0) = han1
                     partSchaft(ind2, 1) = han2
                     partSchaft(ind2, 2) = han3
-                    ' doppPers partner-only rows refer to partSchaft rows by index, so they follow
-                    ' every swap.
+                    ' doppPers partner-only rows and the koord of partner-only persons refer to
+                    ' partSchaft rows by index, so they follow every swap.
                     doppPersAnpassen(a, ind2)
                 End If
             Next
@@ -655,16 +655,28 @@ Partial Public Class StammbAusg
         Next
     End Sub
     ''' <summary>
-    ''' Applies only to rows with a negative clan, where column 2 holds a partSchaft row index.
+    ''' Applies only to rows with a negative clan, where column 2 holds a partSchaft row index, and
+    ''' likewise to the koord of persons in bearbPers with a negative clan, where column 1 holds it.
     ''' </summary>
     Public Sub doppPersAnpassen(ByVal ind1 As Integer, ByVal ind2 As Integer)
-        Dim a As Integer
+        Dim a, pers As Integer
         For a = 0 To doppPers.GetLength(0) - 1
             If doppPers(a, 3) < 0 Then
                 If doppPers(a, 2) = ind1 Then
                     doppPers(a, 2) = ind2
                 ElseIf doppPers(a, 2) = ind2 Then
                     doppPers(a, 2) = ind1
+                End If
+            End If
+        Next
+        For a = 0 To bearbPers.Length - 1
+            pers = bearbPers(a)
+            If pers = 0 Then Exit For
+            If koord(pers, 2) < 0 Then
+                If koord(pers, 1) = ind1 Then
+                    koord(pers, 1) = ind2
+                ElseIf koord(pers, 1) = ind2 Then
+                    koord(pers, 1) = ind1
                 End If
             End If
         Next

@@ -485,7 +485,7 @@ Partial Public Class StammbAusg
         mZaehl = verwSchaft.GetLength(2)
         While mZaehl >= 10
             n = n + 1
-            mZaehl = Int(mZaehl / 19)
+            mZaehl = Int(mZaehl / 10)
         End While
         abstandP = Math.Max(i, n)
 

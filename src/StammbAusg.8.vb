@@ -529,10 +529,10 @@ Partial Public Class StammbAusg
         Next
         el = 0
         If n <= n1 Then el = partSchaft(n, 1) _
-            Else If n2 < n1 Then el = partSchaft(n2, 0)
+            Else If n2 <= n1 Then el = partSchaft(n2, 0)
         If el = 0 Then Return abstPtStr
         gerade = koord(el, 2)
-        If n >= n1 And n2 < n1 Then n = n2
+        If n > n1 And n2 <= n1 Then n = n2
         s = "▲" & verweise(n)
         ' If the text has no "-", the partner's clan number is appended, counted from 1 as in the
         ' headings.

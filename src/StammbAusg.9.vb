@@ -367,12 +367,15 @@ Partial Public Class StammbAusg
                     ausgstr = ausgstr.Replace("┬", "\u9516?")
                     ausgstr = ausgstr.Replace("┴", "\u9524?")
                     ausgstr = ausgstr.Replace("┼", "\u9532?")
+                    ausgstr = ausgstr.Replace("└", "\u9492?")
+                    ausgstr = ausgstr.Replace("┘", "\u9496?")
+                    ausgstr = ausgstr.Replace("├", "\u9500?")
 
                     ausgstr = ausgstr & "\par"
                     PrintLine(1, ausgstr)
                 Next
-                If a < seitTeil.GetLength(0) - 1 Then
-                    ' bis auf die letzte seite einen Seitenumbruch aktivieren
+                If a < seitTeil.GetLength(0) - 1 Or abschnit < seitTeil(a, 1) - 1 Then
+                    ' bis auf den letzten Abschnitt der letzten Seite einen Seitenumbruch aktivieren
                     PrintLine(1, "\page")
                 End If
             Next

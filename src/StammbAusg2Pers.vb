@@ -136,7 +136,7 @@ Public Class StammbAusg2Pers
 
 		If p1 = 0 Or p2 = 0 Then Exit Sub
 
-		sText = VerwandtschaftAufbereiten(p1, p2, 0)
+		sText = VerwandtschaftAufbereiten(p1, p2, -1)
 
 		tb1.Text = sText
 	End Sub
@@ -322,9 +322,8 @@ Public Class StammbAusg2Pers
 		si1 = koord(p1, 2)
 		si2 = koord(p2, 2)
 
-		' Row doppIndex describes the person's second placement. Row 0 is indistinguishable from
-		' "none".
-		If doppIndex > 0 Then si1 = doppPers(doppIndex, 3)
+		' Row doppIndex describes the person's second placement; -1 means none.
+		If doppIndex >= 0 Then si1 = doppPers(doppIndex, 3)
 
 		sText = "#  "
 
@@ -394,7 +393,7 @@ Public Class StammbAusg2Pers
 			End If
 
 			' The alternative placement applies only to the first segment.
-			vorPK = 0
+			vorPK = -1
 			si1 = pos
 		Next
 
@@ -546,11 +545,11 @@ Public Class StammbAusg2Pers
 		Dim ebene As Integer
 
 		Dim maxFoot, minFoot, maxHead, minHead As Object
-		If doppIndex = 0 Then maxFoot = koord(p, 0)
-		If doppIndex = 0 Then minFoot = koord(p, 1)
+		If doppIndex < 0 Then maxFoot = koord(p, 0)
+		If doppIndex < 0 Then minFoot = koord(p, 1)
 
-		If doppIndex > 0 Then maxFoot = doppPers(doppIndex, 1)
-		If doppIndex > 0 Then minFoot = doppPers(doppIndex, 2)
+		If doppIndex >= 0 Then maxFoot = doppPers(doppIndex, 1)
+		If doppIndex >= 0 Then minFoot = doppPers(doppIndex, 2)
 
 		maxHead = koord(pp, 0)
 		minHead = koord(pp, 1)
@@ -690,7 +689,7 @@ Public Class StammbAusg2Pers
 				p2 = doppPers(i, 2)
 				If partSchaft(p2, 0) = pp Then p = partSchaft(p2, 1)
 				If partSchaft(p2, 1) = pp Then p = partSchaft(p2, 0)
-				rs2 = VerwandtschaftAufbereiten(p, pp, 0)
+				rs2 = VerwandtschaftAufbereiten(p, pp, -1)
 			Else
 				rs2 = VerwandtschaftAufbereiten(pp, pp, i)
 			End If

@@ -53,7 +53,11 @@ Partial Public Class StammbVergl
             i1Ort2 = zuordO(i1Ort1, 1)
             ort2 = locaten2(i1Ort2)
             'identisch eintragen:
-            ort1.identisch = ort2.identisch = SindGleichNo(ort1.notizen, ort2.notizen)
+            ' locat is a Structure, so the copies are written back into both arrays.
+            ort1.identisch = SindGleichNo(ort1.notizen, ort2.notizen)
+            ort2.identisch = ort1.identisch
+            locaten1(zuordO(i1Ort1, 0)) = ort1
+            locaten2(i1Ort2) = ort2
         Next i1Ort1
 
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -657,7 +657,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
     nnr = 0
     neuSchlL = New Hashtable
     teil = gedLines.ReadLine
-    Do While teil <> Nothing 'Job durchführen
+    Do While teil IsNot Nothing 'Job durchführen
       '0 @I133794@ INDI kann "0 @I13045@ INDI 234" sein
       If teil.StartsWith("0 ") Then
         ' letzt is reset at every level-0 line. A record with a key stays excluded unless its

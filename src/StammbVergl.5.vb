@@ -392,10 +392,8 @@ Ende:
         Dim nr As Integer
         Dim line, text1 As String
         text1 = sr1.ReadLine
-        ' In VB "= Nothing" is also true for an empty string, so reading stops at end of file and
-        ' at the first empty line. A line holding only blanks does not stop it, because TrimEnd is
-        ' applied after this test.
-        Do Until text1 = Nothing
+        ' Reading stops only at the end of the file; an empty line is copied like any other line.
+        Do Until text1 Is Nothing
             line = text1.TrimEnd
             j = line.Length
 

@@ -88,7 +88,7 @@ Partial Public Class StammbVergl : Inherits Form
         Dim det As Details = New Details(True)
 
         zeile = gedcp.ReadLine
-        While zeile <> Nothing
+        While zeile IsNot Nothing
             ' Level-1 CONT and CONC lines stay untrimmed so spaces at the start or end of
             ' continued note text are kept. All other lines are trimmed, and laeng is taken
             ' afterwards.
@@ -242,10 +242,12 @@ Partial Public Class StammbVergl : Inherits Form
                     uninder = True
                     indif = True
                     akt = Aktion.Nam
-                    ' Example "1 NAME John /Smith/": the slash is at 12; without slashes the line
-                    ' is "1 NAME John Smith", so persname is "Smith" and the first 12 characters,
-                    ' trimmed, leave vorname "John".
+                    ' Example "1 NAME John /Smith/": the slash is at 12; with the slashes removed
+                    ' the line is "1 NAME John Smith", so persname is "Smith" and the first 12
+                    ' characters, trimmed, leave vorname "John". Without a slash the whole text
+                    ' is the given name.
                     unva = zeile.IndexOf("/")
+                    If unva < 0 Then unva = zeile.Length
                     zeile = zeile.Replace("/", "").Trim()
                     ' With an empty surname, "1 NAME John //" shrinks to 11 characters; the
                     ' padding keeps Substring(12) valid and yields "".
@@ -445,7 +447,8 @@ Partial Public Class StammbVergl : Inherits Form
                     End If
                     noted.inhalt = noted.inhalt + zeile.Substring(7)
                 End If
-                If zeile = "1 CONT" Then inder = True
+                ' An empty CONT line is a blank line of the note text.
+                If zeile = "1 CONT" Then inder = True : noted.inhalt = noted.inhalt + ControlChars.CrLf
                 If zeile.StartsWith("1 CONC ") Then inder = True : noted.inhalt = noted.inhalt + zeile.Substring(7)
                 If zeile.StartsWith("0 @N") And zeile.EndsWith("@ NOTE") Then inder = True
                 If inder = False Then UndefAnfueg(zeile, akt, schlDetail)

@@ -217,6 +217,8 @@ Partial Public Class StammbVergl
 #Region "UndefAnfueg"
     Public Sub UndefAnfueg(ByVal zeile As String, ByVal aktStat As Aktion, ByVal schl As String)
         Dim i As Integer
+        ' An empty line holds no key and is passed over.
+        If zeile.Length = 0 Then Exit Sub
         i = undef.Length
         ' The search starts at index 2, e.g. "2 FOO bar" gives ps = 5 and the key "2 FOO". zeile
         ' needs at least two characters, or IndexOf throws.
@@ -269,7 +271,7 @@ Partial Public Class StammbVergl
         Dim hinzf As Boolean = False
         Dim s5 As String
         For Each s5 In doppel
-            If s5 = zeile Then
+            If s5 = zeile & schl Then
                 hinzf = True
                 Exit For
             End If

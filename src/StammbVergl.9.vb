@@ -401,6 +401,11 @@ Partial Public Class StammbVergl
             If t <> Nothing Then personen(i).beerdaten.loc = t
             If t <> Nothing Then personen(i).beerdaten.locnr = Zahl(s)
 
+            s = personen(i).confdaten.loc
+            t = OrtBereitst(s, locaten)
+            If t <> Nothing Then personen(i).confdaten.loc = t
+            If t <> Nothing Then personen(i).confdaten.locnr = Zahl(s)
+
             s = personen(i).emigdaten.loc
             t = OrtBereitst(s, locaten)
             If t <> Nothing Then personen(i).emigdaten.loc = t
@@ -689,6 +694,7 @@ Partial Public Class StammbVergl
             ' --- schließen
             FileClose(2)
         Catch ex As Exception
+            FileClose(2)
             MsgBox("Fehler beim Erzeugen der Datei")
         End Try
 

@@ -45,9 +45,9 @@ Module StammbZubeh
         Dim Zahl As Integer
         Dim Ergebnis As Boolean = True
         Try
-            ' Val reads only a leading number and gives 0 for none, so "12abc" and "abc" pass;
-            ' only values beyond the Integer range make CInt throw.
-            Zahl = CInt(Val(UebText))
+            ' CInt throws for text that is no number, such as "abc" or "12abc", and for values
+            ' beyond the Integer range.
+            Zahl = CInt(UebText)
         Catch ex As Exception
             Ergebnis = False
         End Try

@@ -16,6 +16,11 @@ Public Class AusgTests
         Assert.DoesNotContain("Kurt", einfach) ' a partner only
         Assert.Contains("Jan", einfach)
         f.Close()
+        ' Karl's second wife, a child of Sippe 1, stands in the last partnership: the reference of
+        ' the chain is drawn beside her too
+        f = Ausgabe(Ordner(), "Zweitehe.ged")
+        Assert.Equal(2, f.rtfVorschau.Text.Split({"▲a-2"}, StringSplitOptions.None).Length - 1)
+        f.Close()
     End Sub
 
     <Fact>
@@ -57,6 +62,17 @@ Public Class AusgTests
             End Sub)
         Assert.StartsWith("#  Stein, Lisa, 21 SEP 1952" & vbCrLf & "oo Roth, Max, 14 JUL 1950", text)
         Assert.Contains(" < Roth, Georg, 12 JAN 1900" & vbCrLf & " > Roth, Marta, 19 AUG 1927" & vbCrLf & " > Stein, Lisa", text)
+        f.Close()
+        ' Lena, placed twice in the grid, in the first row of the list: the second way is shown
+        f = Ausgabe(Ordner(), "Stieftochter.ged")
+        Dialoge(Sub() f.mnuVerw2Weg.PerformClick(),
+            Sub(d)
+                Dim z As StammbAusg2Pers = CType(d, StammbAusg2Pers)
+                z.btnOK.PerformClick()
+                text = z.tb1.Text
+            End Sub)
+        Assert.Equal("#  Vogt, Lena, 1 JAN 1897" & vbCrLf & " < Berg, Anna, 1 JAN 1875" & vbCrLf &
+                     "oo Adler, Anton, 1 JAN 1870" & vbCrLf & "oo Vogt, Lena, 1 JAN 1897", text.Trim())
         f.Close()
     End Sub
 

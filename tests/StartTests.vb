@@ -20,6 +20,19 @@ Public Class StartTests
         Next
         Assert.True(f.btnSpeichern.Enabled)
         f.Close()
+        ' a blank line does not end the reading, and a person without a name line and without a
+        ' family, or a name without slashes, is read as well
+        Dim daten As String = Ordner()
+        f = Ausgabe(daten, "Lesen1.ged")
+        Assert.Equal({",  (4)", ", Karl Roth (1)", "Roth, Hans (3)", "Roth, Ida (2)"}, f.cbStartpers.Items.Cast(Of String)().ToArray())
+        Assert.Contains("Hans", f.rtfVorschau.Text)
+        ' a person number with letters is not taken for a number (after the warning on the numbering)
+        File.WriteAllText(Path.Combine(daten, "Buchst.ged"), "0 @I1x@ INDI" & vbCrLf & "0 TRLR")
+        f.tbGedDatei.Text = Path.Combine(daten, "Buchst.ged")
+        Dim meldung As String = Nothing
+        Dialoge(Sub() f.btnEinlesen.PerformClick(), Nothing, Sub(m) meldung = Meldungstext(m))
+        Assert.Equal("Fehler 0 @I1x@ INDI", meldung)
+        f.Close()
     End Sub
 
     <Fact>
@@ -56,6 +69,17 @@ Public Class StartTests
         Assert.Equal(10, f.liste2.Items.Count)
         Assert.True(f.btnPersZuord.Enabled)
         Assert.StartsWith("9 JAN 1965      Becker, Thomas", ListenZeilen(Sub() f.mnuGebListe.PerformClick())(0))
+        f.Close()
+        ' a blank line, a name without slashes, a blank note line and the place of a confirmation
+        Dim titel As List(Of String) = Nothing
+        f = Vergleich(Ordner(), "Lesen1.ged", "Lesen2.ged", titel)
+        Assert.Equal({"undef. Ortsangaben in 1. Datei"}, titel)
+        Assert.Equal(4, f.liste1.Items.Count)
+        Assert.Contains(", Karl Roth / 4 APR 1870", f.liste1.Items.Cast(Of String)())
+        f.btnPersZuord.PerformClick()
+        f.btnSpeichern.PerformClick()
+        Dim text As String = File.ReadAllText(f.tbDiffDatei.Text, System.Text.Encoding.Default)
+        Assert.Matches("Pers-Notiz: Zeile eins +Zeile eins", text)
         f.Close()
     End Sub
 

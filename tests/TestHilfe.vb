@@ -86,9 +86,10 @@ Public Module TestHilfe
             End Sub)
     End Sub
 
-    ''' <summary>StammbVergl shown, with both files read in.</summary>
+    ''' <summary>StammbVergl shown, with both files read in; titel: the windows that the reading opened.</summary>
     Public Function Vergleich(ByVal ordner As String, Optional ByVal datei1 As String = "Beispiel1.ged",
-                              Optional ByVal datei2 As String = "Beispiel2.ged") As StammbVergl
+                              Optional ByVal datei2 As String = "Beispiel2.ged",
+                              Optional ByRef titel As List(Of String) = Nothing) As StammbVergl
         ' Sub Main shows StammbAusg first, which sets its shared AuswahlPersonen
         If StammbAusg.AuswahlPersonen Is Nothing Then
             Dim a As New StammbAusg
@@ -102,7 +103,7 @@ Public Module TestHilfe
         f.tbDiffDatei.Text = Path.Combine(ordner, "Unterschiede.txt")
         f.tbDiffGed.Text = Path.Combine(ordner, "Unterschiede.ged")
         f.tbFixZuord.Text = ""
-        Dialoge(Sub() f.btnEinlesen.PerformClick())
+        titel = Dialoge(Sub() f.btnEinlesen.PerformClick())
         Return f
     End Function
 

@@ -112,6 +112,18 @@ Public Class VerglTests
         Assert.DoesNotContain("Thomas", ged)
         Assert.EndsWith("0 TRLR" & vbCrLf, ged)
         f.Close()
+        ' a blank line in the file does not end the copy
+        f = Vergleich(Ordner(), "Lesen1.ged", "Lesen2.ged")
+        f.btnPersZuord.PerformClick()
+        Dialoge(Sub() f.btnSpeiGed.PerformClick(),
+            Sub(d)
+                Dim umf As StammbVglUmf = CType(d, StammbVglUmf)
+                umf.radErste.Checked = True
+                umf.radErstePer.Checked = True
+                umf.btnOK.PerformClick()
+            End Sub)
+        Assert.Contains("0 @N1@ NOTE", File.ReadAllText(f.tbDiffGed.Text, System.Text.Encoding.Default))
+        f.Close()
     End Sub
 
     <Fact>
@@ -193,6 +205,13 @@ Public Class VerglTests
         Assert.Contains("0 @I9@ INDI" & vbCrLf & "1 NAME Jan /Roth/", ged)
         Assert.DoesNotContain("Otto", ged)
         Assert.DoesNotContain("@F5@", ged)
+        f.Close()
+        ' a blank line in the file does not end the copy
+        a = Ausgabe(ordner, "Lesen1.ged")
+        a.Close()
+        f = Vergleich(ordner, "Lesen1.ged", "Lesen1.ged")
+        Dialoge(Sub() f.mnuTeilbaum.PerformClick(), Sub(m) Knopf(m, "No"))
+        Assert.Contains("1 NAME Ida /Roth/", File.ReadAllText(f.tbDiffGed.Text, System.Text.Encoding.Default))
         f.Close()
     End Sub
 
