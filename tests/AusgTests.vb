@@ -53,6 +53,19 @@ Public Class AusgTests
     Public Sub ZweiWegeVerwandtschaftVonVettern()
         Dim f As StammbAusg = Ausgabe(Ordner(), "Vettern.ged")
         Assert.True(f.mnuVerw2Weg.Enabled)
+        Dim text As String = ZweiWege(f)
+        Assert.StartsWith("#  Stein, Lisa, 21 SEP 1952" & vbCrLf & "oo Roth, Max, 14 JUL 1950", text)
+        Assert.Contains(" < Roth, Georg, 12 JAN 1900" & vbCrLf & " > Roth, Marta, 19 AUG 1927" & vbCrLf & " > Stein, Lisa", text)
+        f.Close()
+        ' Lena, placed twice in the grid, in the first row of the list: the second way is shown
+        f = Ausgabe(Ordner(), "Stieftochter.ged")
+        Assert.Equal("#  Vogt, Lena, 1 JAN 1897" & vbCrLf & " < Berg, Anna, 1 JAN 1875" & vbCrLf &
+                     "oo Adler, Anton, 1 JAN 1870" & vbCrLf & "oo Vogt, Lena, 1 JAN 1897", ZweiWege(f).Trim())
+        f.Close()
+    End Sub
+
+    ' Sonderfunktionen "2-Wege-Verwandtschaften": the text the dialog shows after OK
+    Private Function ZweiWege(ByVal f As StammbAusg) As String
         Dim text As String = Nothing
         Dialoge(Sub() f.mnuVerw2Weg.PerformClick(),
             Sub(d)
@@ -60,21 +73,8 @@ Public Class AusgTests
                 z.btnOK.PerformClick()
                 text = z.tb1.Text
             End Sub)
-        Assert.StartsWith("#  Stein, Lisa, 21 SEP 1952" & vbCrLf & "oo Roth, Max, 14 JUL 1950", text)
-        Assert.Contains(" < Roth, Georg, 12 JAN 1900" & vbCrLf & " > Roth, Marta, 19 AUG 1927" & vbCrLf & " > Stein, Lisa", text)
-        f.Close()
-        ' Lena, placed twice in the grid, in the first row of the list: the second way is shown
-        f = Ausgabe(Ordner(), "Stieftochter.ged")
-        Dialoge(Sub() f.mnuVerw2Weg.PerformClick(),
-            Sub(d)
-                Dim z As StammbAusg2Pers = CType(d, StammbAusg2Pers)
-                z.btnOK.PerformClick()
-                text = z.tb1.Text
-            End Sub)
-        Assert.Equal("#  Vogt, Lena, 1 JAN 1897" & vbCrLf & " < Berg, Anna, 1 JAN 1875" & vbCrLf &
-                     "oo Adler, Anton, 1 JAN 1870" & vbCrLf & "oo Vogt, Lena, 1 JAN 1897", text.Trim())
-        f.Close()
-    End Sub
+        Return text
+    End Function
 
     <Fact>
     Public Sub BegrenzungEndetBeimPartner()
