@@ -345,7 +345,7 @@ Partial Public Class StammbVergl
         ''' </summary>
         Public Function Unterschiede(ByVal dat As datStru) As String()
             Dim US(-1) As String
-            Dim df As datStru, df1, df2 As Details, _
+            Dim df As datStru, _
                       s1, s2 As String, _
                     i1, i2, n, k As Integer, ss1() As String, ss2() As String
             Dim t1, t2 As datStru.Typen

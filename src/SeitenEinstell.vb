@@ -50,9 +50,6 @@ Public Class SeitenEinstell
         Dim grafObj As Graphics
         Dim stringSize As SizeF
         Dim seitH, seitW As Integer
-        Dim pmargins As Printing.Margins
-        Dim rec As Rectangle
-        Dim colWidth As Integer
 
         If upSchrift.Value = 0 Then Exit Sub
         ' Without a printer that gives a measurement Graphics (Mono does not implement the call)
@@ -269,17 +266,12 @@ Public Class SeitenEinstell
         'indem für resultierende DruckBlattanzahl die einzelnen Partnerschaften je Blatt in eine Zeichenbox
         'eingetragen werden
 
-        Dim seitN As Integer 'gesamte Anzahl der seitTeil-Zeilen, wobei pro Zeile 1 vollstaendiges DruckBlatt beschrieben wird
-        Dim seiteS As Integer
-        Dim seiteZ As Integer
         Dim seiteK As Integer
         Dim grafObj As Graphics
         Dim spla As Integer
         Dim zeilh As Integer
-        Dim SeitenNr As Integer
         Dim h As Integer
         Dim l As Integer
-        Dim seitenHundertst As Integer
         Dim brush As Brush
         Dim brush2 As Brush
         Dim Pos As Point
@@ -290,13 +282,8 @@ Public Class SeitenEinstell
         Dim zeilenk As Integer
         Dim zeilen As Integer
         Dim seitenK As Integer
-        Dim seitenG As Integer
-        Dim colWidth As Integer
         Dim rowHeigth As Integer
         Dim rowHeigth2 As Integer
-        Dim colWidthDez As Integer
-        Dim emptyStr As String
-        Dim font As Font
 
         'Werden die Parameter noch nicht berechnet ?
         If seitTeil Is Nothing Then Exit Sub

@@ -10,7 +10,7 @@ Partial Public Class StammbAusg
         ReDim familien(6, 4) ' 7e bis 5 P
         ReDim ausschluesse(-1)
         '          Pers-Rec au/lebt h/k vorname famname   lebdaten
-        Dim p0, p1, p2, p3, p4, p5, p6 As Person
+        Dim p1, p2, p3, p4, p5, p6 As Person
         Dim p7, p8, p9, p10, p11, p12 As Person
         Dim p13, p14 As Person
         ' Indices 1 to 14 are filled. prs(0) stays unused so that 0 can mean "no person" in
@@ -295,7 +295,7 @@ Partial Public Class StammbAusg
         Dim uc1, uc2 As Char
         Dim antw As DialogResult
         Dim ln, k As Integer
-        Dim rtfPf, rtfEndg, neuEndg, ti As String
+        Dim rtfPf, rtfEndg, neuEndg As String
         rtfPf = tbRtfDatei.Text.Trim
         ln = rtfPf.Length
         If ln < 5 Then Exit Sub
@@ -462,7 +462,7 @@ Partial Public Class StammbAusg
             ByVal e As System.EventArgs) Handles btnEinlesen.Click
         Dim fk As Boolean
         Dim anz, anzSpalten, anzPers As Integer
-        Dim [me], pr, ix, fa As Integer
+        Dim [me], ix, fa As Integer
         Dim st As String
         Dim s(1) As String
         verarbeitet = False
@@ -600,7 +600,6 @@ Partial Public Class StammbAusg
         ' Index 0 of prs is never a person, so the loop starts at 1. The padding is stored into
         ' the strings themselves, which is why display code trims the names again.
         Dim prsLaenge As Integer = prs.Length - 1
-        Dim ln As Integer
         Dim lr As Integer
         Dim prx As Integer
         Dim lu As Integer
@@ -661,8 +660,8 @@ Partial Public Class StammbAusg
     Private Sub btnStart_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles btnStart.Click
 
-        Dim fk, bearb As Boolean
-        Dim anzFam, letztPers, p0, ix, x, z, ue, anzFamP1 As Integer
+        Dim bearb As Boolean
+        Dim anzFam, letztPers, p0, ix, x, anzFamP1 As Integer
         Dim st As String
         Dim s(1) As String
         ' Arrays initialisieren, startpers aufs Array verw, anzeigen

@@ -171,11 +171,7 @@ Partial Public Class StammbAusg
 
         Dim persListe As PersListe = New PersListe()
         Dim ipers As Integer
-        Dim fname As String
-        Dim vname As String
         Dim n As Integer
-        Dim n1 As Integer
-        Dim n2 As Integer
 
         While n < AuswahlPersonen.Length
             ipers = AuswahlPersonen(n)
@@ -190,7 +186,6 @@ Partial Public Class StammbAusg
     Private Sub mnuVerw2Pers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVerw2Pers.Click
         Dim objektsammlung() As Object
         Dim anzahl As Integer
-        Dim position As Integer
 
         anzahl = cbStartpers.Items.Count
         ReDim objektsammlung(anzahl - 1)
@@ -216,8 +211,6 @@ Partial Public Class StammbAusg
 
     Private Sub mnuGebListe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuGebListe.Click
         Dim geblist As GebListe = New GebListe()
-        Dim famn As String
-        Dim vorn As String
         Dim pnr As Integer
         Dim pers As Person
 

@@ -683,14 +683,13 @@ Partial Public Class StammbAusg
     End Sub
     Public Sub kontrollPruef()
         'kontr
-        Dim a, b, c, d, e, f As Integer
+        Dim a, b, c, d, e As Integer
         Dim g As Integer
         Dim ausgabe As String
         Dim vorhanden As Boolean
         Dim h As Boolean
         Dim i As Integer
-        Dim j As Integer
-        Dim k, l, m, n As Integer
+        Dim k, l, m As Integer
 
         'Kontrolle koord::verwSchaft
         For a = 0 To bearbPers.Length - 1

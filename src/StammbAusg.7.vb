@@ -168,7 +168,7 @@ Partial Public Class StammbAusg
         Dim farbe As Color
         Dim story, abstAlt As String
         Dim abst As Integer
-        Dim textZ, t As String
+        Dim t As String
         Dim m, n, i, j, k, spalte, bereitsM, pNr, pn2, pn3 As Integer
         Dim zeileBelegt As Boolean
         Dim colMaxW() As Integer
@@ -354,8 +354,8 @@ Partial Public Class StammbAusg
     ''' from the code widths.
     ''' </summary>
     Sub verweiseAufbereiten()
-        Dim i, n, j, k, n2, bezug, pers, mZaehl, doppZaehl, zZaehl, zChar, stelleR As Integer
-        Dim nrStr, persStr As String
+        Dim i, n, k, n2, bezug, pers, mZaehl, doppZaehl, zZaehl, zChar, stelleR As Integer
+        Dim persStr As String
 
         ReDim verweise(partSchaft.GetLength(0) - 1)
         Dim bezZaehl(partSchaft.GetLength(0) - 1) As Integer

@@ -7,7 +7,7 @@ Partial Public Class StammbAusg
         Dim abst As String
         Dim abstB As Integer
         Dim farbe As Color
-        Dim mitte, mittP, gesAbst, zeilEnde As Integer
+        Dim mitte, zeilEnde As Integer
         Dim schriftM As Font
         Dim lin As Integer
         Dim zeilMax As Integer = verwSchaft.GetLength(0) - 1
@@ -15,8 +15,7 @@ Partial Public Class StammbAusg
         Dim spaltMax As Integer = verwSchaft.GetLength(1) - 1
         Dim kind, kinderS As Integer
         Dim partMax As Integer = partSchaft.GetLength(0) - 1
-        Dim sonderP, posB, porg, spaMax, eltern, spaltM, perz As Integer
-        Dim vgrad As Boolean
+        Dim sonderP, posB, spaMax, eltern, spaltM, perz As Integer
         Dim punkte1, perw, abst1, zeilMin As Integer
         Dim hatP(,) As Boolean
         Dim vf(,) As Integer
@@ -384,11 +383,10 @@ Partial Public Class StammbAusg
     ''' it out. The result is 0 when none applies.
     ''' </summary>
     Public Function PartnerErmitteln(ByVal pp As Integer, ByVal sippe As Integer) As Integer
-        Dim spalt, lin, n, zeile, vgrad As Integer
+        Dim spalt, n, zeile, vgrad As Integer
         Dim n1 As Integer = partSchaft.GetLength(0) - 1
         Dim rueck As Integer
         Dim umw As Boolean
-        Dim i, u As Integer
 
         For n = 0 To n1
             If partSchaft(n, 0) = pp And partSchaft(n, 2) = sippe Then
@@ -453,7 +451,7 @@ Partial Public Class StammbAusg
     ''' CInt rounds half to even.
     ''' </summary>
     Public Function mitteKinderErmittl(ByVal zeile As Integer, ByVal spalte As Integer) As Integer
-        Dim kinder, akt, punkte1, punkte2, sonder, eltern1, eltern2, abst As Integer
+        Dim kinder, akt, punkte1, punkte2 As Integer
         kinder = kinderAnz(zeile, spalte)
         Dim spaltenA As Integer = posByte.GetLength(1)
         punkte1 = posByte(zeile + 1, spalte) + HalbBreit(zeile + 1, spalte)
@@ -514,7 +512,7 @@ Partial Public Class StammbAusg
         Dim n, n1, n2 As Integer
         Dim el As Integer
         Dim s As String
-        Dim rest, gerade As Integer
+        Dim gerade As Integer
 
         n1 = partSchaft.GetLength(0) - 1
         For n = 0 To n1

@@ -539,8 +539,6 @@ Public Class StammbAusg2Pers
 		Dim ok As Boolean
 		Dim a(), b() As Integer
 		Dim ai As Integer	'Index-Var
-		Dim ai2 As Integer
-		Dim rk As Integer
 		Dim rs As String
 		Dim ebene As Integer
 

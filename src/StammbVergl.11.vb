@@ -287,9 +287,8 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
   Public Function TeilbaumFamilien(ByVal teilPers() As Integer) As Integer()
     'erzeugt den Vektor mit den im Teilstammbaum enthaltenen Familien-Nummern
     'anhand der übergebenen Personenliste (je zu vergl. Stammbaum)
-    Dim i, e1, e2, enpers, laenge, ehe As Integer
+    Dim i, e1, enpers, laenge, ehe As Integer
     Dim p1, p2, k1 As Boolean 'Person 1 dabei usw
-    Dim p1d, p2d As Boolean 'Person 1 des Datensatzes dabei usw
     Dim fami1 As familie
     Dim teilFam(), merk() As Integer
     ReDim teilFam(-1), merk(-1)
@@ -491,7 +490,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
   End Function
 
   Public Function NotizAnfuegen(ByVal notizen() As Integer, ByVal neuNotiz As Integer) As Integer()
-    Dim teilPerson, neuPerson As Integer
+    Dim neuPerson As Integer
 
     ' Zero means no note. Unlike LocatAnfuegen there is no duplicate check: a note linked twice
     ' appears twice, which the membership test in TeilbaumGedcom tolerates.
@@ -519,7 +518,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
     laepers = 0
     laevor = 0
     Dim laenge As Integer
-    Dim i, pers As Integer
+    Dim pers As Integer
     Dim persDat As person
     For Each pers In teilPers
       persDat = personen1(pers)
@@ -545,9 +544,9 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
   Public Sub AusgTeilPers(ByVal pers As person)
     'listet alle Personen und deren Lebensdaten, familien ohne Einzelheiten
 
-    Dim i, pers1 As Integer
+    Dim i As Integer
     Dim d1, d2 As datStru
-    Dim ausg, alles(), person1 As String
+    Dim ausg, alles() As String
 
     ausg = pers.persname
     ausg = ausg.PadRight(laepers)
@@ -569,9 +568,9 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
     'listet alle Familien und deren Daten
 
     Dim d1, d2 As datStru
-    Dim ausg, alles(), person1 As String
-    Dim pers, ihr0 As person
-    Dim i, a As Integer
+    Dim ausg, alles() As String
+    Dim pers As person
+    Dim i As Integer
 
     i = fam.part1
     ' A partner number of 0 or less is shown as blank columns of the same width.

@@ -541,7 +541,6 @@ Partial Public Class StammbVergl
 
     Private Sub btnFixZuord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFixZuord.Click
         Dim f As System.IO.FileInfo
-        Dim ua As String
         Try
             ' The FileInfo constructor throws on malformed paths, which the Catch reports.
             f = New System.IO.FileInfo(tbFixZuord.Text)

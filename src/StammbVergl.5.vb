@@ -16,7 +16,7 @@ Partial Public Class StammbVergl
         Dim dlg As New StammbVglUmf
         dlg.tbDateiGed.Text = tbDiffGed.Text
         Dim gleich As Boolean = True
-        Dim j, erster, zweit As Integer
+        Dim j, erster As Integer
         ' Checking file 1 is enough because a matched pair shares identisch. With no matched
         ' families gleich stays True, and both family options are disabled.
         For j = 0 To anzZuordF - 1
@@ -209,7 +209,7 @@ Ende:
     Public Sub SpeiGed(ByVal personen() As person, ByVal familien() As familie,
     ByVal dateiname As String, ByVal zusaetzl As Boolean,
     ByVal per As Boolean, ByVal fam As Boolean)
-        Dim i, j, ausgangsZahl, spei, indi, ausgangsNot As Integer
+        Dim i, j, ausgangsZahl, spei As Integer
         Dim eins, zwei As Integer
         Dim indis(-1), fams(-1), notes(-1) As Integer
         Const anfang1 As Integer = 1
@@ -537,7 +537,7 @@ wei:        If sourceopen Then PrintLine(1, text1)
     ''' Collects the notes of every detail in dets, skipping zeros.
     ''' </summary>
     Public Sub SpeichernNoti(ByRef speiNoti() As Integer, ByVal dets() As Details)
-        Dim i, j As Integer
+        Dim i As Integer
 
         For Each det As Details In dets
             For Each i In det.notnr
@@ -582,8 +582,7 @@ wei:        If sourceopen Then PrintLine(1, text1)
     End Sub
 
     Private Sub btnZuord_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnZuord.Click
-        Dim i, eintr1, eintr2, j, k, l As Integer
-        Dim einPers As person
+        Dim eintr1, eintr2, j, k As Integer
         Dim gleich As Boolean
 
         '  ------   --------------------------------------

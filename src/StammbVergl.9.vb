@@ -205,7 +205,6 @@ Partial Public Class StammbVergl
         ' Rückgabe von Personen mit aufgelösten Notizinhalten
 
         Dim i, j As Integer
-        Dim a, b As Integer
         Dim s, t As String
 
 
