@@ -2,10 +2,6 @@ Imports System.Math
 Partial Public Class StammbAusg
     Inherits System.Windows.Forms.Form
 
-#Region "Deklarationen"
-
-#End Region
-
 #Region "überarbeiten"
     ''' <summary>
     ''' Handles one family per call. Returns True after placing its members, or False once no

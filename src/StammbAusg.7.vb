@@ -1,12 +1,6 @@
 Partial Public Class StammbAusg
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-
-#End Region
-
-
     ''' <summary>
     ''' Reports inconsistencies by message box without stopping: unprocessed persons, persons placed
     ''' twice, and a total that differs from the number of persons.

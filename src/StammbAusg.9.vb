@@ -3,8 +3,6 @@ Imports System.IO
 Partial Public Class StammbAusg
     Inherits System.Windows.Forms.Form
 
-    ' sein?
-
 #Region " gemeinsam fuer Text und Rtf "
 
     ''' <summary>

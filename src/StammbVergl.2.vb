@@ -10,8 +10,4 @@
 Partial Public Class StammbVergl
     Inherits System.Windows.Forms.Form
 
-#Region " Vom Compiler generierter Code "  '===========================================Codegeneriert
-
-#End Region
-
 End Class

@@ -4,14 +4,6 @@ Imports System.Drawing
 
 Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
 
-#Region " GUI-Komponenten"
-
-#End Region
-
-#Region " Menüs"
-
-#End Region
-
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(StammbVergl))
         Me.tbGedDatei1 = New System.Windows.Forms.TextBox

@@ -3,10 +3,6 @@ Imports System.Text
 Partial Public Class StammbVergl
     Inherits System.Windows.Forms.Form
 
-
-#Region " Windows Form Designer generated code "
-
-
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' fortsetzen is True only if the form is closed via btnEnde or mnuAusgabe. mnuEnde and the
         ' window close box leave it False.
@@ -45,7 +41,6 @@ Partial Public Class StammbVergl
         rm = New Resources.ResourceManager("StammbZubeh.Hilfe", a)
 
     End Sub
-#End Region
 
     Private Sub btnEnde_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnde.Click
         fortsetzen = True

@@ -1,11 +1,6 @@
 Imports System.IO
 
 Partial Public Class StammbVergl : Inherits Form
-#Region "Variablen"
-
-#End Region
-#Region "Konstante"
-#End Region
 #Region "Lesen"
     ''' <summary>
     ''' Reads the file in one of two passes. With personen = Nothing it only counts and fills

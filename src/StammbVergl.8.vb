@@ -3,14 +3,6 @@ Imports StringCollection = System.Collections.Specialized.StringCollection
 Partial Public Class StammbVergl
     Inherits System.Windows.Forms.Form
 
-#Region "Arrays undef, undefAnz, undefBez"
-
-#End Region
-
-#Region "  Hilfs-Variablen  "
-#End Region
-
-
 #Region "Private Sub for Vergleichen"
 #Region "AktA"
     ''' <summary>

@@ -5,10 +5,6 @@ Imports System.Text
 Partial Public Class StammbVergl
     Inherits System.Windows.Forms.Form
 
-    '-------------------------------------------------- Variablen
-
-    '-------------------------------------------------- Prozeduren
-
     ' Personen- und Familiendaten vor Abgleich sortieren
     ' ============================================================================================
     Public Sub Sortieren( _
@@ -976,9 +972,5 @@ Partial Public Class StammbVergl
         anzZuordP = k
 
     End Sub
-
-#Region "Vom designer"
-
-#End Region
 
 End Class
