@@ -198,7 +198,7 @@ Partial Public Class StammbAusg
             tbRtfDatei.Text = SaveFileDialog1.FileName
     End Sub
     ' Aufruf bei [F1], 
-    Private Sub Form1_HelpRequested(ByVal sender As System.Object, _
+    Private Sub StammbAusg_HelpRequested(ByVal sender As System.Object, _
             ByVal hlpevent As System.Windows.Forms.HelpEventArgs) _
             Handles Me.HelpRequested
         mnuHilfeGrund_Click(sender, hlpevent)

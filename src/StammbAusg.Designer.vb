@@ -493,7 +493,7 @@ Partial Public Class StammbAusg : Inherits System.Windows.Forms.Form
 
 #End Region
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub StammbAusg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         fortsetzen = False
         ' An empty array with zero elements, not Nothing.
         ReDim AuswahlPersonen(-1)

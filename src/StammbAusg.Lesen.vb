@@ -201,7 +201,7 @@ Partial Public Class StammbAusg
 
     End Sub
 
-    Private Sub mnu2WegVerwandt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVerw2Weg.Click
+    Private Sub mnuVerw2Weg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVerw2Weg.Click
         Dim pers2 As StammbAusg2Pers = New StammbAusg2Pers(Nothing, prs, koord, doppPers, verwSchaft, partSchaft)
 
         pers2.partKetten = partKetten

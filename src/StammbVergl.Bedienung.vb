@@ -3,7 +3,7 @@ Imports System.Text
 Partial Public Class StammbVergl
     Inherits System.Windows.Forms.Form
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub StammbVergl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' fortsetzen is True only if the form is closed via btnEnde or mnuAusgabe. mnuEnde and the
         ' window close box leave it False.
         fortsetzen = False
@@ -131,7 +131,7 @@ Partial Public Class StammbVergl
         If r = DialogResult.OK Then tbDiffGed.Text = SaveFileDialog1.FileName
     End Sub
 
-    Private Sub StammbVgl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub StammbVergl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F2 Then
             ' F2 opens the dialog for the focused box. Any other focus falls back to file 1.
             If tbGedDatei2.Focused Then
@@ -240,7 +240,7 @@ Partial Public Class StammbVergl
 #Region " Kontexthilfe "
 
 
-    Private Sub Form2_HelpRequested(ByVal sender As System.Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub StammbVergl_HelpRequested(ByVal sender As System.Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         mnuHilfeVergl_Click(sender, hlpevent)
         ' Marks the F1 request as handled, so the basic help is shown once and the event goes no
         ' further.
@@ -563,7 +563,7 @@ Partial Public Class StammbVergl
     End Sub
 
 
-    Private Sub btnVerarb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPersZuord.Click
+    Private Sub btnPersZuord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPersZuord.Click
         ' While schritt is 1, this click runs the automatic matching by places and identity. Once
         ' it is 2, each further click opens the deviation dialog instead.
         If schritt = 1 Then ZuordnenOrte()
