@@ -7,7 +7,7 @@ Partial Public Class StammbAusg
     ''' Handles one family per call. Returns True after placing its members, or False once no
     ''' pending person belongs to an unprocessed family.
     ''' </summary>
-    Public Function FamilieBearbeiten() As Object
+    Public Function FamilieBearbeiten() As Boolean
         Dim tauschFlag, tauschFlagNeu As Boolean
         tauschFlag = False
         Dim a, j, l, f, han1, gef1, tauschPart, e, b, tauschPers, m, g, h, tauschLage, i, k As Integer

@@ -4,93 +4,48 @@ Partial Public Class StammbAusg
     ' stellt Bsp-Familien dar in ein Array 'familien', Cbox füllen
     Public Sub beispielDarstellen2()
 
-        Dim fa, [me] As Integer
+        Dim fa, pnr As Integer
         ' 7 families by 5 columns. Columns 0 and 1 hold the partners' prs indices, and columns 2
         ' to 4 hold the children. An unused cell stays 0, and 0 is never a person.
         ReDim familien(6, 4) ' 7e bis 5 P
         ReDim ausschluesse(-1)
         '          Pers-Rec au/lebt h/k vorname famname   lebdaten
-        Dim p1, p2, p3, p4, p5, p6 As Person
-        Dim p7, p8, p9, p10, p11, p12 As Person
-        Dim p13, p14 As Person
         ' Indices 1 to 14 are filled. prs(0) stays unused so that 0 can mean "no person" in
         ' familien.
         ReDim prs(14)
 
-        With prs(1)
-            p1 = New Person("Lindner", "Wilhelm", _
+        prs(1) = New Person("Lindner", "Wilhelm", _
             "05 DEC 1906", "22 JAN 1996", "1906-1996", True)
-            prs(1) = p1
-        End With
-        With prs(2)
-            p2 = New Person("Falk", "Hildegard", _
+        prs(2) = New Person("Falk", "Hildegard", _
             "19 FEB 1919", "24 MAR 1991", "1919-1991", False)
-            prs(2) = p2
-        End With
-        With prs(3)
-            p3 = New Person("Lindner", "Stefan", _
+        prs(3) = New Person("Lindner", "Stefan", _
             "20 FEB 1948", "", "1948-", True)
-            prs(3) = p3
-        End With
-        With prs(4)
-            p4 = New Person("Lindner", "Peter", _
+        prs(4) = New Person("Lindner", "Peter", _
             "16 APR 1949", "", "1949-", True)
-            prs(4) = p4
-        End With
-        With prs(5)
-            p5 = New Person("Lindner", "Michael", _
+        prs(5) = New Person("Lindner", "Michael", _
             "06 AUG 1952", "", "1952-", True)
-            prs(5) = p5
-        End With
         ' Persons with a death date are marked as not living. All others keep what the Person
         ' constructor set.
         prs(1).lebt = False
         prs(2).lebt = False
-        With prs(6)
-            p6 = New Person("Brandt", "Sabine", _
+        prs(6) = New Person("Brandt", "Sabine", _
             "31 MAR 1957", "", "1957-", False)
-            prs(6) = p6
-        End With
-        With prs(7)
-            p7 = New Person("Köhler", "Heike", _
+        prs(7) = New Person("Köhler", "Heike", _
             "28 OCT 1949", "", "1949-", False)
-            prs(7) = p7
-        End With
-        With prs(8)
-            p8 = New Person("Vogt", "Monika", _
+        prs(8) = New Person("Vogt", "Monika", _
             "05 MAY 1965", "", "1965-", False)
-            prs(8) = p8
-        End With
-        With prs(9)
-            p9 = New Person("Brandt", "Heinrich", _
+        prs(9) = New Person("Brandt", "Heinrich", _
             "02 JUL 1926", "15 MAR 2005", "1926-2005", True)
-            prs(9) = p9
-        End With
-        With prs(10)
-            p10 = New Person("Kramer", "Ingrid", _
+        prs(10) = New Person("Kramer", "Ingrid", _
             "16 APR 1935", "", "1935-", False)
-            prs(10) = p10
-        End With
-        With prs(11)
-            p11 = New Person("Köhler", "Walter", _
+        prs(11) = New Person("Köhler", "Walter", _
             "17 AUG 1924", "08 MAY 2003", "1924-2003", True)
-            prs(11) = p11
-        End With
-        With prs(12)
-            p12 = New Person("Seidel", "Gisela", _
+        prs(12) = New Person("Seidel", "Gisela", _
             "17 JUL 1929", "", "1929-", False)
-            prs(12) = p12
-        End With
-        With prs(13)
-            p13 = New Person("Vogt", "Friedrich", _
+        prs(13) = New Person("Vogt", "Friedrich", _
             "08 MAR 1927", "02 MAR 2006", "1927-2006", True)
-            prs(13) = p13
-        End With
-        With prs(14)
-            p14 = New Person("Haase", "Erika", _
+        prs(14) = New Person("Haase", "Erika", _
             "12 APR 1927", "", "1927-", False)
-            prs(14) = p14
-        End With
         prs(9).lebt = False
         prs(11).lebt = False
         prs(13).lebt = False
@@ -123,10 +78,10 @@ Partial Public Class StammbAusg
 
         'Startpersonen-ComboBox füllen
         Dim st As String
-        For [me] = 1 To prs.Length - 1
+        For pnr = 1 To prs.Length - 1
             ' Trim removes the centring spaces that NamenLaengeAnpassen added.
-            st = prs([me]).famname.Trim & ", " & prs([me]).vorname.Trim
-            st = st & " (" & [me].ToString & ")"
+            st = prs(pnr).famname.Trim & ", " & prs(pnr).vorname.Trim
+            st = st & " (" & pnr.ToString & ")"
             cbStartpers.Items.Add(st)
         Next
         cbStartpers.SelectedIndex = 0
@@ -462,7 +417,7 @@ Partial Public Class StammbAusg
             ByVal e As System.EventArgs) Handles btnEinlesen.Click
         Dim fk As Boolean
         Dim anz, anzSpalten, anzPers As Integer
-        Dim [me], ix, fa As Integer
+        Dim pnr, ix, fa As Integer
         Dim st As String
         Dim s(1) As String
         verarbeitet = False
@@ -562,11 +517,11 @@ Partial Public Class StammbAusg
         Application.DoEvents()
         pgrFortschritt.Value = 0
         pgrFortschritt.Maximum = prs.Length - 1
-        For [me] = 1 To prs.Length - 1
-            pgrFortschritt.Value = [me]
+        For pnr = 1 To prs.Length - 1
+            pgrFortschritt.Value = pnr
             Application.DoEvents()
-            st = prs([me]).famname.Trim & ", " & prs([me]).vorname.Trim
-            st = st & " (" & [me].ToString & ")"
+            st = prs(pnr).famname.Trim & ", " & prs(pnr).vorname.Trim
+            st = st & " (" & pnr.ToString & ")"
             cbStartpers.Items.Add(st)
         Next
         pgrFortschritt.Visible = False
@@ -777,10 +732,9 @@ Partial Public Class StammbAusg
     Public Sub AuswahlPersBelegen()
         Dim ku, li, su As Integer
         Dim ob As String
-        Dim [me] As Integer = bearbPers.Length
 
         Dim akt As Person
-        Dim arr([me] - 1) As String
+        Dim arr(bearbPers.Length - 1) As String
         For ku = 0 To bearbPers.Length - 1
             li = bearbPers(ku)
             ' prs index 0 is never a person, so the first 0 marks the end of the filled part. If

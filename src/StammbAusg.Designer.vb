@@ -538,8 +538,7 @@ Partial Public Class StammbAusg : Inherits System.Windows.Forms.Form
         mnuVerw2Weg.Enabled = False
 
         'Ressource-Manager aufrufen:
-        Dim assm As System.Reflection.Assembly = Me.GetType().Assembly
-        assm = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim assm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         ' The base name must match the embedded resource name, or GetObject throws
         ' MissingManifestResourceException.
         rm = New System.Resources.ResourceManager("StammbZubeh.Hilfe", assm)

@@ -34,8 +34,7 @@ Partial Public Class StammbVergl
 
         ' Ressource-Manager holen
 
-        Dim a As System.Reflection.Assembly = Me.GetType.Assembly
-        a = System.Reflection.Assembly.GetExecutingAssembly
+        Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
         ' Help texts are read from this resource by key. The key is the prefix "Vergl_" or
         ' "Beide_" plus the topic string.
         rm = New Resources.ResourceManager("StammbZubeh.Hilfe", a)
