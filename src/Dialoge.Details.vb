@@ -123,7 +123,7 @@ Partial Public Class StammbVergl
         ''' arrays, so they go through the Object overload as string arrays.
         ''' </summary>
         Private Sub add(ByVal feldL As Details, ByVal klarT As String, ByVal syntx As String, ByVal langT As String)
-            add(feldL.__, klarT, syntx, langT)
+            add(feldL.inhalt, klarT, syntx, langT)
             add(feldL.datum, klarT & "-Datum", syntx & "-DATE", langT & "-Datum")
             add(feldL.ort, klarT & "-Ort", syntx & "-PLAC", langT & "-Ort")
             add(feldL.loc, klarT & "-Loc", syntx & "--_LOC", langT & "-Ortsangabe")
@@ -237,7 +237,7 @@ Partial Public Class StammbVergl
         ''' </summary>
         Private Sub ZaehlDetail(ByVal anzahlElem As Integer(), ByVal det As Details)
             With det
-                If .__ <> Nothing AndAlso .__.Length > 0 Then anzahlElem(0) += 1
+                If .inhalt <> Nothing AndAlso .inhalt.Length > 0 Then anzahlElem(0) += 1
                 If .datum <> Nothing AndAlso .datum.Length > 0 Then anzahlElem(1) += 1
                 If .ort <> Nothing AndAlso .ort.Length > 0 Then anzahlElem(2) += 1
                 If .loc <> Nothing AndAlso .loc.Length > 0 Then anzahlElem(3) += 1
@@ -469,7 +469,7 @@ Partial Public Class StammbVergl
         ''' IstLeer and ZaehlDetail would then throw on tel.
         ''' </summary>
         Sub New(ByVal unbenutzt As Boolean)
-            __ = "" : datum = "" : ort = "" : loc = "" : locnr = 0
+            inhalt = "" : datum = "" : ort = "" : loc = "" : locnr = 0
             adr = "" : behoe = "" : quel = ""
             typ = "" : age = "" : vertr = ""
             email = ""
@@ -484,7 +484,7 @@ Partial Public Class StammbVergl
         Public Function IstLeer() As Boolean
             Dim istLe As Boolean = True
             With me
-                If .__       <> Nothing Then istLe = False
+                If .inhalt   <> Nothing Then istLe = False
                 If .datum    <> Nothing Then istLe = False
                 If .ort      <> Nothing Then istLe = False
                 If .loc      <> Nothing Then istLe = False

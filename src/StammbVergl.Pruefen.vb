@@ -46,7 +46,7 @@ Partial Public Class StammbVergl
             ' stores "Hans".
             If zeile.Length > pos Then
                 If zeile.Substring(pos, 1) = " " Then
-                    det.__ = zeile.Substring(pos + 1)
+                    det.inhalt = zeile.Substring(pos + 1)
                 End If
             End If
             'neuer Name wurde gefunden ==> Nickname anhaengen
@@ -68,7 +68,7 @@ Partial Public Class StammbVergl
         dets(i) = New Details(True)
         If zeile.Length > pos Then
             If zeile.Substring(pos, 1) = " " Then
-                dets(i).__ = zeile.Substring(pos + 1)
+                dets(i).inhalt = zeile.Substring(pos + 1)
             End If
         End If
     End Sub
