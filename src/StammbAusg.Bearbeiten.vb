@@ -8,10 +8,10 @@ Partial Public Class StammbAusg
     ''' pending person belongs to an unprocessed family.
     ''' </summary>
     Public Function FamilieBearbeiten() As Boolean
-        Dim tauschFlag, tauschFlagNeu As Boolean
-        tauschFlag = False
-        Dim a, j, l, f, han1, gef1, tauschPart, e, b, tauschPers, m, g, h, tauschLage, i, k As Integer
-        Dim anrag, mehrfGef As Boolean
+        Dim gefunden, schonBearb As Boolean
+        gefunden = False
+        Dim a, j, l, f, persOben, gef1, mitglied, e, b, tauschPers, m, g, h, passPers, i, k As Integer
+        Dim geschwEnde, geschwFrei As Boolean
         For j = 0 To bearbPers.Length - 1
             If bearbPersErled(j) = False Then
                 e = bearbPers(j)
@@ -20,22 +20,22 @@ Partial Public Class StammbAusg
                 For f = 0 To familien.GetLength(0) - 1
                     If bearbFamilien(f) = False Then
                         For g = 0 To familien.GetLength(1) - 1
-                            If familien(f, g) = e Then tauschFlag = True
+                            If familien(f, g) = e Then gefunden = True
                         Next
                     End If
-                    If tauschFlag = True Then Exit For
+                    If gefunden = True Then Exit For
                 Next
 
-                If tauschFlag = True Then Exit For
+                If gefunden = True Then Exit For
                 ' A person with no unprocessed family left is flagged done, so later calls skip
                 ' them.
                 bearbPersErled(j) = True
             End If
-            If tauschFlag = True Then Exit For
+            If gefunden = True Then Exit For
         Next
         ' The loops above end by Exit For, so f still indexes the family that contains e.
         l = f
-        If tauschFlag = False Then
+        If gefunden = False Then
             FamilieBearbeiten = False    'kontr'
             Exit Function
         End If
@@ -47,12 +47,12 @@ Partial Public Class StammbAusg
         'ist Person noch unbearbeitet?
         If m < 0 And familien(l, 2) = 0 Then
             'Person kommt als unbearb. in neue Fam.
-            If familien(l, 0) = e Then tauschPart = familien(l, 1)
-            If familien(l, 1) = e Then tauschPart = familien(l, 0)
+            If familien(l, 0) = e Then mitglied = familien(l, 1)
+            If familien(l, 1) = e Then mitglied = familien(l, 0)
             bearbFamilien(l) = True
 
-            If tauschPart > 0 Then
-                PartnerAufnehmen(e, tauschPart, -1, False)
+            If mitglied > 0 Then
+                PartnerAufnehmen(e, mitglied, -1, False)
             End If
             FamilieBearbeiten = True        'kontr'
             Exit Function       'oberes Objekt beendet
@@ -74,10 +74,10 @@ Partial Public Class StammbAusg
                 koord(e, 1) = 0
                 koord(e, 2) = h
 
-                If familien(l, 0) = e Then tauschPart = familien(l, 1)
-                If familien(l, 1) = e Then tauschPart = familien(l, 0)
+                If familien(l, 0) = e Then mitglied = familien(l, 1)
+                If familien(l, 1) = e Then mitglied = familien(l, 0)
 
-                partSchaftSippeZu(e, tauschPart, h)
+                partSchaftSippeZu(e, mitglied, h)
                 FamilieBearbeiten = True        'kontr'
                 Exit Function       'oberes Objekt beendet
             End If
@@ -129,12 +129,12 @@ Partial Public Class StammbAusg
         ' otherwise 0. The partner then gets its own column 0 or a new clan layer.
         gef1 = pruefMehrfVorh(l, e)
         If gef1 > 0 Then
-            tauschLage = pruefPassSippe(gef1)
+            passPers = pruefPassSippe(gef1)
 
-            If tauschLage > 0 Then
-                a = koord(tauschLage, 0)
-                b = koord(tauschLage, 1)
-                m = koord(tauschLage, 2)
+            If passPers > 0 Then
+                a = koord(passPers, 0)
+                b = koord(passPers, 1)
+                m = koord(passPers, 2)
             Else
                 h = verwSchaft.GetLength(2)
                 verwSchaftErweit(ErweitMod.hinten, 0, 0)
@@ -154,36 +154,36 @@ Partial Public Class StammbAusg
         Next
 
         For f = 0 To familien.GetLength(1) - 1
-            tauschPart = familien(l, f)
-            If f >= 2 And tauschPart = 0 Then Exit For
+            mitglied = familien(l, f)
+            If f >= 2 And mitglied = 0 Then Exit For
             ' e itself is skipped by treating its slot as empty.
-            If f = j Then tauschPart = 0
-            tauschFlagNeu = False
+            If f = j Then mitglied = 0
+            schonBearb = False
             ' A member already in bearbPers is marked so that its new position goes to doppPers
             ' instead of a second bearbPers entry.
             For g = 0 To bearbPers.Length - 1
-                If tauschPart = 0 Then Exit For
+                If mitglied = 0 Then Exit For
                 If bearbPers(g) = 0 Then Exit For
-                If bearbPers(g) = tauschPart Then tauschFlagNeu = True
+                If bearbPers(g) = mitglied Then schonBearb = True
             Next
 
             ' If the partner in gef1 is already listed, its coordinates are left alone at the end.
-            If tauschFlagNeu = True And tauschPart = gef1 Then gef1 = 0
+            If schonBearb = True And mitglied = gef1 Then gef1 = 0
 
             '----------
-            If j >= 2 And f < 2 And tauschPart > 0 Then
-                tauschFlag = False
+            If j >= 2 And f < 2 And mitglied > 0 Then
+                gefunden = False
                 If a > 0 Then
-                    han1 = verwSchaft(a - 1, b, m)
-                    If han1 > 0 Then tauschFlag = True
+                    persOben = verwSchaft(a - 1, b, m)
+                    If persOben > 0 Then gefunden = True
                 End If
-                If tauschFlag = True Then
-                    PartnerAufnehmen(han1, tauschPart, m, tauschFlagNeu)
+                If gefunden = True Then
+                    PartnerAufnehmen(persOben, mitglied, m, schonBearb)
                     ' The partnership is already recorded, so h = -1 skips the recording step at
                     ' the end of the loop.
                     h = -1
                 End If
-                If tauschFlag = False Then
+                If gefunden = False Then
                     i = a - 1
                     k = b
                     h = m
@@ -193,12 +193,12 @@ Partial Public Class StammbAusg
                         a = 1
                         i = i + 1
                     End If
-                    verwSchaft(i, k, h) = tauschPart
+                    verwSchaft(i, k, h) = mitglied
                 End If
             End If
 
             '----------
-            If j < 2 And f >= 2 And tauschPart > 0 Then
+            If j < 2 And f >= 2 And mitglied > 0 Then
                 ' Grows the grid downward so that row a + 1 exists.
                 If a = verwSchaft.GetLength(0) - 1 Then
                     'Strukturmodifizieren
@@ -207,16 +207,16 @@ Partial Public Class StammbAusg
                 If verwSchaft(a + 1, b, m) = 0 Then
                     g = b
                 Else
-                    mehrfGef = False
+                    geschwFrei = False
                     For g = b + 1 To verwSchaft.GetLength(1) - 1
-                        anrag = SuchObGeschwEnde(a, g, m)
-                        If anrag = True Then Exit For
+                        geschwEnde = SuchObGeschwEnde(a, g, m)
+                        If geschwEnde = True Then Exit For
 
-                        mehrfGef = SuchObGeschwFrei(a + 1, g, m)
-                        If mehrfGef = True Then Exit For
+                        geschwFrei = SuchObGeschwFrei(a + 1, g, m)
+                        If geschwFrei = True Then Exit For
                     Next
                     ' Inserting after g - 1 clears column g, which the child then takes.
-                    If mehrfGef = False Then
+                    If geschwFrei = False Then
                         'Strukturmodifizieren
                         verwSchaftErweit(ErweitMod.rechts, g - 1, m)
                     End If
@@ -224,20 +224,20 @@ Partial Public Class StammbAusg
                 i = a + 1
                 k = g
                 h = m
-                verwSchaft(i, k, h) = tauschPart
+                verwSchaft(i, k, h) = mitglied
             End If
 
             '--------------------------
-            If j < 2 And f < 2 And tauschPart > 0 Then
+            If j < 2 And f < 2 And mitglied > 0 Then
                 If familien(l, 2) > 0 Then
                     'SippBaum erhalten
-                    PartnerAufnehmen(e, tauschPart, m, tauschFlagNeu)
+                    PartnerAufnehmen(e, mitglied, m, schonBearb)
                 Else
-                    PartnerAufnehmen(e, tauschPart, -1, tauschFlagNeu)
+                    PartnerAufnehmen(e, mitglied, -1, schonBearb)
                 End If
                 For g = 0 To ausschluesse.Length - 1
                     If l = ausschluesse(g) Then
-                        PersonErledigt(tauschPart)
+                        PersonErledigt(mitglied)
                         Exit For
                     End If
                 Next
@@ -245,16 +245,16 @@ Partial Public Class StammbAusg
             End If
 
             '-----------------------------------
-            If j >= 2 And f >= 2 And tauschPart > 0 Then
-                mehrfGef = False
-                anrag = False
+            If j >= 2 And f >= 2 And mitglied > 0 Then
+                geschwFrei = False
+                geschwEnde = False
                 For g = b + 1 To verwSchaft.GetLength(1) - 1
-                    anrag = SuchObGeschwEnde(a - 1, g, m)
-                    If anrag = True Then Exit For
-                    mehrfGef = SuchObGeschwFrei(a, g, m)
-                    If mehrfGef = True Then Exit For
+                    geschwEnde = SuchObGeschwEnde(a - 1, g, m)
+                    If geschwEnde = True Then Exit For
+                    geschwFrei = SuchObGeschwFrei(a, g, m)
+                    If geschwFrei = True Then Exit For
                 Next
-                If mehrfGef = False Then
+                If geschwFrei = False Then
                     'Strukturmodifizieren
                     verwSchaftErweit(ErweitMod.rechts, g - 1, m)
                 End If
@@ -267,15 +267,15 @@ Partial Public Class StammbAusg
                 i = a
                 k = g
                 h = m
-                verwSchaft(i, k, h) = tauschPart
+                verwSchaft(i, k, h) = mitglied
             End If
             '-----------
 
-            If tauschPart > 0 And h >= 0 Then
-                If tauschFlagNeu = False Then
-                    BearbPersonAufnehmen(tauschPart, i, k, h)
+            If mitglied > 0 And h >= 0 Then
+                If schonBearb = False Then
+                    BearbPersonAufnehmen(mitglied, i, k, h)
                 Else
-                    doppPersAufnehmen(tauschPart, i, k, h)
+                    doppPersAufnehmen(mitglied, i, k, h)
                 End If
             End If
         Next

@@ -616,7 +616,7 @@ Partial Public Class StammbAusg
             ByVal e As System.EventArgs) Handles btnStart.Click
 
         Dim bearb As Boolean
-        Dim anzFam, letztPers, p0, ix, x, anzFamP1 As Integer
+        Dim anzFam, letztPers, p0, ix, x, startPers As Integer
         Dim st As String
         Dim s(1) As String
         ' Arrays initialisieren, startpers aufs Array verw, anzeigen
@@ -654,12 +654,12 @@ Partial Public Class StammbAusg
         ' prs index. Example: "Lindner, Wilhelm (1)" has "(" at 17 and length 20, so Substring(18,
         ' 1) gives "1".
         st = st.Substring(p0 + 1, x - p0 - 2)
-        anzFamP1 = Int32.Parse(st)
-        verwSchaft(0, 0, 0) = anzFamP1
-        bearbPers(0) = anzFamP1
-        koord(anzFamP1, 0) = 0 ' Verw.ebene
-        koord(anzFamP1, 1) = 0 ' Zeileindex
-        koord(anzFamP1, 2) = 0 ' Spaltenindex
+        startPers = Int32.Parse(st)
+        verwSchaft(0, 0, 0) = startPers
+        bearbPers(0) = startPers
+        koord(startPers, 0) = 0 ' Verw.ebene
+        koord(startPers, 1) = 0 ' Zeileindex
+        koord(startPers, 2) = 0 ' Spaltenindex
         ' 'VWA' ist für neue Familien um eine Ebene erweiterbar.
         ' bearbFamilien() wird mit jeder Verw.ebene einen Eintrag
         ' mehr enthalten.
