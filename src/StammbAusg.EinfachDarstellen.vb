@@ -158,11 +158,11 @@ Partial Public Class StammbAusg
     ''' </summary>
     Sub EinfachDarstellen(ByVal sippe As Integer)
         Dim lin1Str, lin2_1Str, lin2_2Str, lin3Str As String
-        Dim leerStr As String = StrDup(4, "─")
+        Dim leerStr As String = StrDup(abstandG, "─")
         Dim farbe As Color
         Dim story, abstAlt As String
         Dim abst As Integer
-        Dim t As String
+        Dim breite As Integer
         Dim m, n, i, j, k, spalte, bereitsM, pNr, pn2, pn3 As Integer
         Dim zeileBelegt As Boolean
         Dim colMaxW() As Integer
@@ -190,7 +190,7 @@ Partial Public Class StammbAusg
         i = verwSchaft.GetLength(0) - 1
         k = verwSchaft.GetLength(1) - 1
         ReDim colMaxW(k)
-        t = 0
+        breite = 0
         For j = 0 To k
             pn2 = 0
             For pNr = 0 To i
@@ -202,8 +202,8 @@ Partial Public Class StammbAusg
             colMaxW(j) = pn2
             ' The total width is the column widths plus a 4-character gap between neighbours;
             ' widths 5 and 7 give 16.
-            t = CDbl(t) + pn2
-            If j > 0 Then t = CDbl(t) + 4
+            breite = breite + pn2
+            If j > 0 Then breite = breite + abstandG
         Next
 
         'größten Index ohne Personen ermitteln
@@ -217,7 +217,7 @@ Partial Public Class StammbAusg
         Next
 
         sippZeilen(sippe, 0) = -1
-        sippZeilen(sippe, 1) = CInt(t)
+        sippZeilen(sippe, 1) = breite
 
         ' zeileBelegt is never reset. Once the first occupied row is found, every later row up to
         ' n is drawn, empty ones included.
@@ -238,7 +238,7 @@ Partial Public Class StammbAusg
                 lin2_2Str = ""
                 For j = 0 To k
                     pn2 = verwSchaft(i, j, sippe)
-                    abst = colMaxW(j) + 4
+                    abst = colMaxW(j) + abstandG
                     If pn2 = 0 Then
                         lin1Str = lin1Str & StrFuell("", abst)
                         lin2_1Str = lin2_1Str & StrFuell("", abst)

@@ -790,7 +790,7 @@ Partial Public Class StammbAusg
             pers = familien(famNr, kind)
             If pers = 0 Then Exit For
             partner = prs(pers)
-            If (kind > 2) Then kindmitteMin += 4
+            If (kind > 2) Then kindmitteMin += abstandG
             kindMitte = kindmitteMin + int(partner.famname.Length / 2)
             kindmitteMin += partner.famname.Length
             If kind = 2 Then kindmitteMax = int(partner.famname.Length / 2)
@@ -925,7 +925,7 @@ Partial Public Class StammbAusg
             ' "  ┌──────" and "─┐ ", 12 characters in all.
             If persIndex = 0 Then        ' Name des ersten Kindes
                 verbindg(3) &= New String(" "c, vorzLaenge) & "┌"
-                verbindg(3) &= New String("─"c, nachzLaenge + 4)
+                verbindg(3) &= New String("─"c, nachzLaenge + abstandG)
 
             ElseIf persIndex = paar - 1 Then
                 verbindg(3) &= New String("─"c, vorzLaenge) & "┐"
@@ -933,7 +933,7 @@ Partial Public Class StammbAusg
 
             Else
                 verbindg(3) &= New String("─"c, vorzLaenge) & "┬"
-                verbindg(3) &= New String("─"c, nachzLaenge + 4)
+                verbindg(3) &= New String("─"c, nachzLaenge + abstandG)
             End If
         Next persIndex
 
