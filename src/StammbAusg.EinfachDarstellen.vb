@@ -20,8 +20,6 @@ Partial Public Class StammbAusg
 
         'Prüfen, ob KO alle bearbeitet wurden
         For i = 1 To koord.GetLength(0) - 1
-            j = koord(i, 0)
-            j = koord(i, 1)
             k = koord(i, 2)
             ' State -2 marks a duplicate; it is counted here instead of being looked up in
             ' bearbPers.
@@ -97,14 +95,6 @@ Partial Public Class StammbAusg
                 ReDim Preserve weitere(n2)
                 weitere(n2) = k
             End If
-            If partSchaft(n, 2) < 0 Then
-                Dim t As String = ""
-                If j > 0 Then t = t & prs(j).vorname & " " & prs(j).famname
-                t = t & " - "
-                If k > 0 Then t = t & prs(k).vorname & " " & prs(k).famname
-                t = t
-            End If
-
         Next
         anzPerson = weitere.Length
 

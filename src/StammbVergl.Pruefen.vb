@@ -175,7 +175,7 @@ Partial Public Class StammbVergl
         ' A continuation line is appended to the address after a line break, e.g. "Hauptstr. 1"
         ' then "12345 Ort" becomes two lines.
         If uakt = UnterAkt.Cont Then
-            If detail.adr = CStr(Nothing) Then detail.adr = ""
+            If detail.adr = Nothing Then detail.adr = ""
             detail.adr = detail.adr & vbCrLf & zeile.Substring(pos)
             ober = True
         End If
@@ -452,7 +452,7 @@ Partial Public Class StammbVergl
         ' Persons with no name are skipped, and an empty name counts as unset too. Here the family
         ' search starts at index 0.
         For Each eni In personen
-            If eni.persname <> CStr(Nothing) Then
+            If eni.persname <> Nothing Then
                 vn = PeFaNoZuZahl(eni.fkind) : fa = eni.indi
                 If vn > 0 Then
                     For e = 0 To famende
@@ -610,7 +610,7 @@ Partial Public Class StammbVergl
         Dim kanz As Integer = anzahlen(1) - 1
         Dim fanz As Integer = anzahlen(2) - 1
         For j = 1 To personen.Length - 1
-            If personen(j).persname = CStr(Nothing) Then
+            If personen(j).persname = Nothing Then
                 personen(j).persname = "fehlt" : personen(j).vorname = j.ToString()
                 personen(j).indi = j
                 ReDim personen(j).notizen(kanz)
