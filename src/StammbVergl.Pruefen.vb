@@ -329,63 +329,63 @@ Partial Public Class StammbVergl
         Dim locnot(-1) As String
         ReDim famfehl(-1)
         Dim e, j As Integer
-        Dim eni As person
-        Dim fai As person
+        Dim pers1 As person
+        Dim pers2 As person
         Dim vn As Integer, fa As Integer, ki As Integer
         Dim famNo As Integer
-        Dim kende As Integer = personen.Length - 1
+        Dim persEnde As Integer = personen.Length - 1
         Dim famende As Integer = familien.Length - 1
-        Dim fense As Integer
+        Dim kindEnde As Integer
         ' The child-slot count is taken from familien(1) and used for every family, so all kinder
         ' arrays must be at least that long. Index 0 of familien is skipped by the family loops.
-        fense = 0 : If familien.Length > 1 Then fense = familien(1).kinder.Length - 1
+        kindEnde = 0 : If familien.Length > 1 Then kindEnde = familien(1).kinder.Length - 1
         For fa = 1 To famende
             famNo = familien(fa).fami
             vn = familien(fa).part1
             ' The new person stands for "not found". The indi <> 0 tests below rely on it staying
             ' at 0.
-            eni = New person
+            pers1 = New person
             ki = familien(fa).part2
-            fai = New person
+            pers2 = New person
             ' vn = 0 means no partner. The Exit For then leaves e at 0, and the vn > 0 test below
             ' skips the error.
-            For e = 0 To kende
+            For e = 0 To persEnde
                 If vn = 0 Then Exit For
                 If personen(e).indi = vn Then
-                    eni = personen(e)
+                    pers1 = personen(e)
                     Exit For
                 End If
             Next
-            If vn > 0 And e > kende Then
+            If vn > 0 And e > persEnde Then
                 FamfehlAnfueg("Fam F" & famNo & ", Part1= I" & vn & " unzulässig")
             End If
-            For e = 0 To kende
+            For e = 0 To persEnde
                 If ki = 0 Then Exit For
                 If personen(e).indi = ki Then
-                    fai = personen(e)
+                    pers2 = personen(e)
                     Exit For
                 End If
             Next
-            If ki > 0 And e > kende Then
+            If ki > 0 And e > persEnde Then
                 FamfehlAnfueg("Fam F" & famNo & ", Part2= I" & ki & " unzulässig")
             End If
             ' A partner found here must list this family among its fpartner references.
-            If eni.indi <> 0 Then
+            If pers1.indi <> 0 Then
                 Dim agef As Boolean
                 agef = False
-                For j = 0 To eni.fpartner.Length - 1
-                    vn = PeFaNoZuZahl(eni.fpartner(j))
+                For j = 0 To pers1.fpartner.Length - 1
+                    vn = PeFaNoZuZahl(pers1.fpartner(j))
                     If vn = famNo Then agef = True
                 Next
                 If Not agef Then
                     FamfehlAnfueg("Fam F" & famNo & ", Part1 I" & familien(fa).part1 & " falsch angelegt")
                 End If
             End If
-            If fai.indi <> 0 Then
+            If pers2.indi <> 0 Then
                 Dim agef As Boolean
                 agef = False
-                For j = 0 To fai.fpartner.Length - 1
-                    vn = PeFaNoZuZahl(fai.fpartner(j))
+                For j = 0 To pers2.fpartner.Length - 1
+                    vn = PeFaNoZuZahl(pers2.fpartner(j))
                     If vn = famNo Then agef = True
                 Next
                 If Not agef Then
@@ -393,16 +393,16 @@ Partial Public Class StammbVergl
                 End If
             End If
             ' Each child must exist, and its fkind reference must point back to this family.
-            For e = 0 To fense
+            For e = 0 To kindEnde
                 vn = familien(fa).kinder(e)
                 If vn > 0 Then
-                    For j = 0 To kende
-                        If personen(j).indi = vn Then eni = personen(j) : Exit For
+                    For j = 0 To persEnde
+                        If personen(j).indi = vn Then pers1 = personen(j) : Exit For
                     Next
-                    If j > kende Then
+                    If j > persEnde Then
                         FamfehlAnfueg("Fam F" & famNo & ", Kind I" & vn & " unzulässig")
                     Else
-                        ki = PeFaNoZuZahl(eni.fkind)
+                        ki = PeFaNoZuZahl(pers1.fkind)
                         If ki <> famNo Then
                             FamfehlAnfueg("Fam F" & famNo & ", Kind I" & vn & " falsch angelegt")
                         End If
@@ -412,8 +412,8 @@ Partial Public Class StammbVergl
         Next
         For e = 1 To famende
             For j = 1 To famende
-                For fa = 0 To fense
-                    For famNo = 0 To fense
+                For fa = 0 To kindEnde
+                    For famNo = 0 To kindEnde
                         ' Within one family, only earlier slots are compared, so a child is not
                         ' matched against itself. For two different families every pair is visited
                         ' in both orders, so one shared child gives two messages.
@@ -436,12 +436,12 @@ Partial Public Class StammbVergl
                 fa = familien(j).part2
                 If vn <> 0 And fa <> 0 Then
                     If vn = fa Then
-                        Dim pio As Integer
+                        Dim persNr As Integer
                         ' This indexes personen directly by the person number, so personen(n) must
                         ' hold the person with indi n, as LeerdatenFuellen arranges for unused
                         ' slots.
-                        pio = personen(vn).indi
-                        FamfehlAnfueg("Person I" & pio & " in Fam F" & _
+                        persNr = personen(vn).indi
+                        FamfehlAnfueg("Person I" & persNr & " in Fam F" & _
                                       familien(e).fami & " / F" & familien(j).fami & _
                                       " widersprüchlich")
                     End If
@@ -451,9 +451,9 @@ Partial Public Class StammbVergl
 
         ' Persons with no name are skipped, and an empty name counts as unset too. Here the family
         ' search starts at index 0.
-        For Each eni In personen
-            If eni.persname <> Nothing Then
-                vn = PeFaNoZuZahl(eni.fkind) : fa = eni.indi
+        For Each pers1 In personen
+            If pers1.persname <> Nothing Then
+                vn = PeFaNoZuZahl(pers1.fkind) : fa = pers1.indi
                 If vn > 0 Then
                     For e = 0 To famende
                         If familien(e).fami = vn Then Exit For
@@ -462,10 +462,10 @@ Partial Public Class StammbVergl
                         FamfehlAnfueg("Person I" & fa & ", Kindsch-Verweis F" & _
                                 vn & " unzulässig")
                     Else
-                        For j = 0 To fense
+                        For j = 0 To kindEnde
                             If familien(e).kinder(j) = fa Then Exit For
                         Next
-                        If j > fense Then
+                        If j > kindEnde Then
                             FamfehlAnfueg("Person I" & fa & ", Kindsch-Verweis F" & _
                                 vn & " falsch")
                         End If
@@ -473,8 +473,8 @@ Partial Public Class StammbVergl
                 End If
                 ' Every partner reference must name an existing family that lists this person as
                 ' Part1 or Part2.
-                For e = 0 To eni.fpartner.Length - 1
-                    vn = PeFaNoZuZahl(eni.fpartner(e)) : fa = eni.indi
+                For e = 0 To pers1.fpartner.Length - 1
+                    vn = PeFaNoZuZahl(pers1.fpartner(e)) : fa = pers1.indi
                     If vn > 0 Then
                         For j = 0 To famende
                             If familien(j).fami = vn Then Exit For

@@ -13,7 +13,7 @@ Partial Public Class StammbVergl
         ' One slot per counted element plus two extra slots for notes and locations; the names and
         ' slots must stay in the same order.
         Dim aElem() As Integer, Elementnam1(), Elementnam2() As String, j As Integer
-        Dim pers As person, fam As familie, kopfo As Boolean
+        Dim pers As person, fam As familie, erster As Boolean
         j = 0
         For Each istr In dstr.elem
             If istr.ZaehlEinbeziehen() Then j = j + 1
@@ -33,19 +33,19 @@ Partial Public Class StammbVergl
         Elementnam1(j) = "Notizen" : Elementnam2(j) = "NOTE" : j = j + 1
         Elementnam1(j) = "Ortangaben" : Elementnam2(j) = "_LOC"
 
-        ' kopfo skips the first person, which only serves as a template like index 0.
-        kopfo = True '1. Datei
+        ' erster skips the first person, which only serves as a template like index 0.
+        erster = True '1. Datei
         For Each pers In personen1
             ' The pairing with familien1(0) only supplies the family part of the structure.
             dstr = New datStru(pers, familien1(0))
-            If Not kopfo Then ElemZaehlen(dstr, aElem)
-            kopfo = False
+            If Not erster Then ElemZaehlen(dstr, aElem)
+            erster = False
         Next pers
-        kopfo = True
+        erster = True
         For Each fam In familien1
             dstr = New datStru(personen1(0), fam)
-            If Not kopfo Then ElemZaehlen(dstr, aElem)
-            kopfo = False
+            If Not erster Then ElemZaehlen(dstr, aElem)
+            erster = False
         Next fam
         ' The last two slots hold totals, not per-element counts: the array lengths minus the
         ' entry at index 0.
@@ -53,9 +53,9 @@ Partial Public Class StammbVergl
         aElem(j) = notizen1.Length() - 1
         j = aElem.Length() - 1
         aElem(j) = locaten1.Length() - 1
-        Dim StaBztRe As New StammbVglAnzElem(aElem, _
+        Dim anzElemDlg As New StammbVglAnzElem(aElem, _
                                              Elementnam1, Elementnam2)
-        StaBztRe.ShowDialog()
+        anzElemDlg.ShowDialog()
     End Sub
 
     ''' <summary>
@@ -119,7 +119,7 @@ Partial Public Class StammbVergl
         Dim Elementanzahl, anzElem, Einzug, EinzEnd As Integer
         Dim syntx As String, Element() As String
         Dim Einrueck() As String, Syntaxis() As String, i As Integer
-        Dim kopfo As Boolean
+        Dim erster As Boolean
         Elementanzahl = 0
         For Each istr In dstr.elem
             If istr.ZaehlEinbeziehen() Then
@@ -142,15 +142,15 @@ Partial Public Class StammbVergl
         Element(Elementanzahl) = "Person"
         Syntaxis(Elementanzahl) = "@I...@ INDI"
         Elementanzahl = Elementanzahl + 1
-        kopfo = True
+        erster = True
         For Each jstr In dstr.elem
             ' The family header is written once, before the first element whose path starts with
             ' "FAM-".
-            If jstr.syntx.StartsWith("FAM-") And kopfo Then
+            If jstr.syntx.StartsWith("FAM-") And erster Then
                 Einrueck(Elementanzahl) = "0"
                 Element(Elementanzahl) = "Familie"
                 Syntaxis(Elementanzahl) = "@F...@ FAM"
-                kopfo = False
+                erster = False
                 Elementanzahl = Elementanzahl + 1
             End If
             If jstr.ZaehlEinbeziehen Then
