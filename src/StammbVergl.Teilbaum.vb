@@ -10,14 +10,14 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
     Public vorname As String 'Das Persönlichkeitsmerkmal (GN); 1x
     Public sex As String 'Geschlecht
     Public namquel As String
-    Public aliasname() As String 'Das Persönlichkeitsmerkmal (NICK); n x
+    Public aliasname() As String 'Das Persönlichkeitsmerkmal (ALIA); n x
     Public nickname() As String 'Das Persönlichkeitsmerkmal (NICK); n x
     Public marrname() As String 'Das Persönlichkeitsmerkmal (MARNM); n x
     Public variname() As String 'Das Persönlichkeitsmerkmal (_NAME); n x
     Public gebdaten As Details 'Geburt
     Public toddaten As Details 'Tod
-    Public taucdaten As Details 'kirchliche Trauung
-    Public tauadaten As Details 'Standesamt. Trauung
+    Public taucdaten As Details 'christliche Taufe
+    Public tauadaten As Details 'Taufe allgemein
     Public beerdaten As Details 'Beerdigung
     Public confdaten As Details 'Konfirmation
     Public emigdaten As Details 'Emigration
@@ -56,18 +56,18 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
   End Structure
 
   Public Sub AusgKinderE(ByVal fam1 As familie, ByVal personen() As person) 'Ausgabe der Kinder der Familie im StammbVergl-Format
-    Dim i, eckind As Integer 'Enkind: Pers-Nummer
+    Dim i, kind As Integer 'Kind: Pers-Nummer
     Dim ausg As String 'Ausgabestring
     For i = 0 To fam1.kinder.Length - 1
-      eckind = fam1.kinder(i)
+      kind = fam1.kinder(i)
       ' Child entries of 0 or less are skipped but still counted, so the printed child numbers can
       ' have gaps. Numbering starts at 0.
-      If eckind > 0 Then
+      If kind > 0 Then
         ausg = "  Kind " & CStr(i) & ": "
-        ausg = ausg & personen(eckind).persname.PadRight(laepers)
+        ausg = ausg & personen(kind).persname.PadRight(laepers)
 
-        ausg = ausg & personen(eckind).vorname.PadRight(laevor)
-        ausg = ausg & personen(eckind).gebdaten.datum.PadRight(laegeb)
+        ausg = ausg & personen(kind).vorname.PadRight(laevor)
+        ausg = ausg & personen(kind).gebdaten.datum.PadRight(laegeb)
         PrintLine(1, ausg)
       End If
     Next
@@ -634,8 +634,8 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
     Dim datei As String = tbGedDatei1.Text
     Dim passt As Boolean 'passt FAMS (Familien-Verzweigung)
     Dim teil As String
-    Dim zeno As Integer
-    Dim zeno0 As Integer
+    Dim listNr As Integer
+    Dim satzNr As Integer
     Dim neuSchlL As Hashtable 'alt: Schlüs, neu: Schlüsselwert
 
     Try
@@ -664,26 +664,26 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         letzt = True
         pnr = GibIdentFeld(teil, True)
         If pnr <> Nothing Then
-          zeno0 = Zahl(pnr)
+          satzNr = Zahl(pnr)
           letzt = False
           If pnr.StartsWith("@I") Then
-            For Each zeno In personen
-              If zeno = zeno0 Then letzt = True
+            For Each listNr In personen
+              If listNr = satzNr Then letzt = True
             Next
           End If
           If pnr.StartsWith("@F") Then
-            For Each zeno In teilFami
-              If zeno = zeno0 Then letzt = True
+            For Each listNr In teilFami
+              If listNr = satzNr Then letzt = True
             Next
           End If
           If pnr.StartsWith("@L") Then
-            For Each zeno In teilLoca
-              If zeno = zeno0 Then letzt = True
+            For Each listNr In teilLoca
+              If listNr = satzNr Then letzt = True
             Next
           End If
           If pnr.StartsWith("@N") Then
-            For Each zeno In teilNoti
-              If zeno = zeno0 Then letzt = True
+            For Each listNr In teilNoti
+              If listNr = satzNr Then letzt = True
             Next
           End If
           If letzt Then
