@@ -1067,7 +1067,7 @@ endefami:
         Dim i1, i2 As Integer
         Dim ki1nr As Integer
         Dim ki2nr As Integer
-        Dim ende2 As Integer
+        Dim relUntersch As Integer
         Dim kizug As Integer
         Dim besch As String
         Dim p As person
@@ -1078,7 +1078,7 @@ endefami:
         Dim dsz As Integer
 
         Dim nsk2 As Integer
-        Dim fei1 As Integer
+        Dim unterschCode As Integer
 
         ReDim nsk1(-1)
         ReDim tk(-1)
@@ -1093,7 +1093,7 @@ endefami:
             'Zugeordnete Kindnr. aus Quelle 2 holen:
             kizug = ZugeordPerson(ki1nr)
             ' Reset for each child, so a code from the previous child is not carried over.
-            ende2 = 0
+            relUntersch = 0
 
             For i2 = 0 To fam2.kinder.Length - 1
                 ki2nr = fam2.kinder(i2)
@@ -1106,13 +1106,13 @@ endefami:
                 'gesuchtes Kind in Quelle 2 gefunden:
                 If ki2nr = kizug Then
                     'pruefen, ob MREL gleich:
-                    ende2 = 0
+                    relUntersch = 0
                     If fam2.mrel(i2) <> fam1.mrel(i1) Then
-                        ende2 = ende2 + 1
+                        relUntersch = relUntersch + 1
                     End If
                     'pruefen, ob FREL gleich:
                     If fam2.frel(i2) <> fam1.frel(i1) Then
-                        ende2 = ende2 + 2
+                        relUntersch = relUntersch + 2
                     End If
                     'Gefundenes Kind gleich?
                     Exit For
@@ -1131,13 +1131,13 @@ endefami:
                 nsk1(dsz) = i1
             End If
 
-            If ende2 > 0 Then
+            If relUntersch > 0 Then
                 dsz = tk.Length
                 ReDim Preserve tk(dsz + 2)
                 tk(dsz + 0) = i1
                 ' i2 still holds the position where the inner loop stopped on the match.
                 tk(dsz + 1) = i2
-                tk(dsz + 2) = ende2
+                tk(dsz + 2) = relUntersch
             End If
 
         Next i1
@@ -1215,7 +1215,7 @@ endefami:
             ki1nr = fam1.kinder(i2)
             p = personen1(ki1nr)
             i3 = tk(i1 + 1)
-            fei1 = tk(i1 + 2)
+            unterschCode = tk(i1 + 2)
             besch = "  Kind u-schied:".PadRight(besbreit)
             'Kinder ausgeben:
             besch = besch & p.persname.PadRight(laepers)
@@ -1224,11 +1224,11 @@ endefami:
             PrintLine(1, besch)
             '2 Teilstösse für MREL und FREL:
             '-------------------------------
-            If fei1 = 1 Or fei1 = 3 Then
+            If unterschCode = 1 Or unterschCode = 3 Then
                 AusgFaTeilU(fam1, fam2, "      MREL:", fam1.mrel(i2), fam2.mrel(i3))
             End If
 
-            If fei1 = 2 Or fei1 = 3 Then
+            If unterschCode = 2 Or unterschCode = 3 Then
                 AusgFaTeilU(fam1, fam2, "      FREL:", fam1.frel(i2), fam2.frel(i3))
             End If
 
