@@ -75,13 +75,13 @@ Public Class StammbAusg2Pers
 
 	Private Sub cbPers1_SelectedIndexChanged(ByVal sender As System.Object, _
 	 ByVal e As System.EventArgs) Handles cbPers1.SelectedIndexChanged
-		Dim dommi, dommi2 As Integer
+		Dim p1, p2 As Integer
 
-		dommi = PersonAusCombobox(cbPers1)
-		dommi2 = PersonAusCombobox(cbPers2)
+		p1 = PersonAusCombobox(cbPers1)
+		p2 = PersonAusCombobox(cbPers2)
 
 		'Buttons nur freigeben, wenn zwei verschiedene Personen gewählt
-		If dommi = 0 Or dommi2 = 0 Or dommi = dommi2 Then
+		If p1 = 0 Or p2 = 0 Or p1 = p2 Then
 			btnOK.Enabled = False
 		Else
 			btnOK.Enabled = True
@@ -147,7 +147,7 @@ Public Class StammbAusg2Pers
 	''' is a partner. A partnership between two persons not placed in any Sippe is never added.
 	''' </summary>
 	Public Sub partKettenErstellen()
-		Dim i, dommiZ, anzPK, anz, sichtb, p1, p2, p, p3, selber, ZA As Integer
+		Dim i, psNr, anzPK, anz, sichtb, p1, p2, p, p3, selber, ZA As Integer
 		Dim bewertet() As Boolean
 
 		'Prinzip:
@@ -175,10 +175,10 @@ Public Class StammbAusg2Pers
 		Do
 			'Schleife über alle Partnerschaften
 			anz = partSchaft.GetLength(0) - 1
-			For dommiZ = 0 To anz
-				If Not bewertet(dommiZ) Then
-					p1 = partSchaft(dommiZ, 0)
-					p2 = partSchaft(dommiZ, 1)
+			For psNr = 0 To anz
+				If Not bewertet(psNr) Then
+					p1 = partSchaft(psNr, 0)
+					p2 = partSchaft(psNr, 1)
 
 					'Zunächst Fälle, bei denen beide eingeordnet
 					If koord(p1, 2) >= 0 And koord(p2, 2) >= 0 Then
@@ -190,7 +190,7 @@ Public Class StammbAusg2Pers
 						partKetten(anzPK)(2) = p1
 						partKetten(anzPK)(3) = p2
 						anzPK += 1
-						bewertet(dommiZ) = True
+						bewertet(psNr) = True
 						Exit For
 					End If
 
@@ -215,7 +215,7 @@ Public Class StammbAusg2Pers
 
 						If i <= partKetten.Length - 1 Then
 							anzPK += 1
-							bewertet(dommiZ) = True
+							bewertet(psNr) = True
 							Exit For
 						End If
 
@@ -259,7 +259,7 @@ Public Class StammbAusg2Pers
 							' value stays negative and the chain remains open.
 							partKetten(i)(1) = koord(p, 2)
 
-							bewertet(dommiZ) = True
+							bewertet(psNr) = True
 						Else
 							' Starts a new chain at the placed partner. Its end Sippe is negative,
 							' so the chain is open.
@@ -271,7 +271,7 @@ Public Class StammbAusg2Pers
 							partKetten(anzPK)(2) = p3
 							partKetten(anzPK)(3) = selber
 							anzPK += 1
-							bewertet(dommiZ) = True
+							bewertet(psNr) = True
 						End If
 						Exit For
 					End If
@@ -280,32 +280,32 @@ Public Class StammbAusg2Pers
 			Next
 
 			'Sobald eine Schleife keinen Eintrag vornehmen konnte, alles erledigt
-			If dommiZ = partSchaft.GetLength(0) Then Exit Do
+			If psNr = partSchaft.GetLength(0) Then Exit Do
 		Loop
 		Me.Cursor = Cursors.Default
 	End Sub
 
 	Public Sub partKettenKontrollanzeige()
-		Dim i, dommiB, dommiS, dommiZ As Integer
-		Dim sDomm As String
+		Dim i, glied, laenge, kette As Integer
+		Dim zeile As String
 
 		'KONTROLLE
 		tb1.Text = "Kontrollanzeige" & vbCrLf
-		For dommiZ = 0 To partKetten.Length - 1
-			sDomm = partKetten(dommiZ)(0) & " - "
-			sDomm += partKetten(dommiZ)(1) & vbTab
-			For dommiB = 2 To partKetten(dommiZ).Length - 1
-				i = partKetten(dommiZ)(dommiB)
-				sDomm += prs(i).famname.Trim & ", " + prs(i).vorname.Trim
-				If dommiB = 2 Then sDomm += " / "
-				If dommiB > 2 Then sDomm += " // "
+		For kette = 0 To partKetten.Length - 1
+			zeile = partKetten(kette)(0) & " - "
+			zeile += partKetten(kette)(1) & vbTab
+			For glied = 2 To partKetten(kette).Length - 1
+				i = partKetten(kette)(glied)
+				zeile += prs(i).famname.Trim & ", " + prs(i).vorname.Trim
+				If glied = 2 Then zeile += " / "
+				If glied > 2 Then zeile += " // "
 			Next
-			dommiS = sDomm.Length
+			laenge = zeile.Length
 			' Each chain has at least two persons, so the line ends in " // ", which is 4
 			' characters.
-			sDomm = sDomm.Substring(0, dommiS - 4) & vbCrLf
+			zeile = zeile.Substring(0, laenge - 4) & vbCrLf
 
-			tb1.Text = tb1.Text & sDomm
+			tb1.Text = tb1.Text & zeile
 		Next
 
 	End Sub
@@ -315,7 +315,7 @@ Public Class StammbAusg2Pers
 	 ByVal doppIndex As Integer) As String
 		Dim PartKette() As Integer
 		Dim j, vorPK, p, nachPK, kettenNr, pos As Integer
-		Dim sText, sDomm, sDomm2 As String
+		Dim sText, anfText, endText As String
 		Dim prv As Collections.ArrayList
 		Dim si1, si2 As Integer
 
@@ -328,26 +328,26 @@ Public Class StammbAusg2Pers
 		sText = "#  "
 
 		'Stehen den Personen Partnerketten vorwärts/rückwärts?
-		sDomm = ""
+		anfText = ""
 		If si1 < 0 Then
 			prv = PartVerknuepfen(p1, False)
 			If prv Is Nothing Then Return "#  Fehler"
 			si1 = prv(0)
 			p1 = prv(1)
-			sDomm = prv(2)
+			anfText = prv(2)
 			' Cuts the leading "oo ". Callers in turn cut this function's leading "#  ".
-			sText &= sDomm.Substring(3)
+			sText &= anfText.Substring(3)
 		Else
 			sText &= PersonInTextform(p1)
 		End If
 
-		sDomm2 = ""
+		endText = ""
 		If si2 < 0 Then
 			prv = PartVerknuepfen(p2, True)
 			If prv Is Nothing Then Return "#  Fehler"
 			si2 = prv(0)
 			p2 = prv(1)
-			sDomm2 = prv(2)
+			endText = prv(2)
 		End If
 
 		'Absteigende und aufsteigende Linien verbinden
@@ -401,7 +401,7 @@ Public Class StammbAusg2Pers
 		'Nochmal für den End
 		If p1 <> p2 Then sText &= InnerhSippeVerkn(p1, p2, vorPK)
 
-		sText &= sDomm2
+		sText &= endText
 
 		Return sText
 	End Function
@@ -411,32 +411,32 @@ Public Class StammbAusg2Pers
 	''' partner text between p and the start person. Returns Nothing if p is in no chain.
 	''' </summary>
 	Public Function PartVerknuepfen(ByVal p As Integer, ByVal vorwaerts As Boolean) As Collections.ArrayList
-		Dim dommiA, dommiB, dommiC, p2 As Integer
+		Dim kette, glied, k, p2 As Integer
 		Dim ha As New Collections.ArrayList
 
-		For dommiA = 0 To partKetten.Length - 1
-			For dommiB = 2 To partKetten(dommiA).Length - 1
-				If partKetten(dommiA)(dommiB) = p Then
-					ha.Add(partKetten(dommiA)(0))
-					ha.Add(partKetten(dommiA)(2))
-					Dim sDomm As String = ""
+		For kette = 0 To partKetten.Length - 1
+			For glied = 2 To partKetten(kette).Length - 1
+				If partKetten(kette)(glied) = p Then
+					ha.Add(partKetten(kette)(0))
+					ha.Add(partKetten(kette)(2))
+					Dim text As String = ""
 
 					'Für Rückwärts
 					If Not vorwaerts Then
-						For dommiC = dommiB To 2 Step -1
-							p2 = partKetten(dommiA)(dommiC)
-							sDomm += "oo " & PersonInTextform(p2)
+						For k = glied To 2 Step -1
+							p2 = partKetten(kette)(k)
+							text += "oo " & PersonInTextform(p2)
 						Next
 					End If
 
 					'Für Vorwärts
 					If vorwaerts Then
-						For dommiC = 3 To dommiB
-							p2 = partKetten(dommiA)(dommiC)
-							sDomm += "oo " & PersonInTextform(p2)
+						For k = 3 To glied
+							p2 = partKetten(kette)(k)
+							text += "oo " & PersonInTextform(p2)
 						Next
 					End If
-					ha.Add(sDomm)
+					ha.Add(text)
 					Return ha
 				End If
 			Next
@@ -448,7 +448,7 @@ Public Class StammbAusg2Pers
 
 	''' <summary>
 	''' Breadth-first search over Sippen, using only closed chains that join two different Sippen.
-	''' Each chain is used at most once. rfok(level) holds triples: chain number, index of the
+	''' Each chain is used at most once. stufen(level) holds triples: chain number, index of the
 	''' predecessor triple in the previous level, and the Sippe reached. The result is an empty
 	''' array both when si1 = si2 and when si2 cannot be reached.
 	''' </summary>
@@ -459,8 +459,8 @@ Public Class StammbAusg2Pers
 		'Je Eintrag werden gespeichert: Kettennr., Index des Vordereintrags, Sippe
 		Dim bewert(partKetten.Length - 1) As Boolean	'Schon bearb. Ketten
 
-		Dim dommiB, dommiA, dommiC, dommiD, p, pp As Integer
-		Dim rfok()() As Integer
+		Dim idx, stufe, kette, laenge, p, pp As Integer
+		Dim stufen()() As Integer
 
 		For p = 0 To partKetten.Length - 1
 			If partKetten(p)(1) = -1 Then bewert(p) = True
@@ -468,61 +468,61 @@ Public Class StammbAusg2Pers
 		Next
 
 
-		ReDim rfok(0)
-		ReDim rfok(0)(2)
-		rfok(0)(0) = -1
-		rfok(0)(1) = -1
-		rfok(0)(2) = si1
+		ReDim stufen(0)
+		ReDim stufen(0)(2)
+		stufen(0)(0) = -1
+		stufen(0)(1) = -1
+		stufen(0)(2) = si1
 
 		Do
 			'Schleife über der ganzen Vordereinträge
-			For dommiA = 0 To rfok.Length - 1
+			For stufe = 0 To stufen.Length - 1
 				'Schleife über alle Personeneinträge
-				For dommiB = 0 To rfok(dommiA).Length - 1 Step 3
+				For idx = 0 To stufen(stufe).Length - 1 Step 3
 					'Zielsippe erreicht?
-					If rfok(dommiA)(dommiB + 2) = si2 Then Exit Do
+					If stufen(stufe)(idx + 2) = si2 Then Exit Do
 				Next
 			Next
 
 			'Überprüfen, ob über Rumpflinie weitere Vordereinträge
-			ReDim Preserve rfok(dommiA)
-			ReDim rfok(dommiA)(-1)
-			For dommiB = 0 To rfok(dommiA - 1).Length - 1 Step 3
-				pp = rfok(dommiA - 1)(dommiB + 2)
+			ReDim Preserve stufen(stufe)
+			ReDim stufen(stufe)(-1)
+			For idx = 0 To stufen(stufe - 1).Length - 1 Step 3
+				pp = stufen(stufe - 1)(idx + 2)
 
-				For dommiC = 0 To bewert.Length - 1
-					If Not bewert(dommiC) Then
-						If partKetten(dommiC)(0) = pp Or partKetten(dommiC)(1) = pp Then
-							If partKetten(dommiC)(0) = pp Then p = partKetten(dommiC)(1)
-							If partKetten(dommiC)(1) = pp Then p = partKetten(dommiC)(0)
+				For kette = 0 To bewert.Length - 1
+					If Not bewert(kette) Then
+						If partKetten(kette)(0) = pp Or partKetten(kette)(1) = pp Then
+							If partKetten(kette)(0) = pp Then p = partKetten(kette)(1)
+							If partKetten(kette)(1) = pp Then p = partKetten(kette)(0)
 
-							dommiD = rfok(dommiA).Length
+							laenge = stufen(stufe).Length
 
-							ReDim Preserve rfok(dommiA)(dommiD + 2)
-							rfok(dommiA)(dommiD) = dommiC	'Kettennr.
-							rfok(dommiA)(dommiD + 1) = dommiB
-							rfok(dommiA)(dommiD + 2) = p
+							ReDim Preserve stufen(stufe)(laenge + 2)
+							stufen(stufe)(laenge) = kette	'Kettennr.
+							stufen(stufe)(laenge + 1) = idx
+							stufen(stufe)(laenge + 2) = p
 
-							bewert(dommiC) = True
+							bewert(kette) = True
 						End If
 					End If
 				Next
 			Next
 
 			'Keine weiteren Einträge vorhanden
-			If rfok(dommiA).Length = 0 Then Return v
+			If stufen(stufe).Length = 0 Then Return v
 		Loop
 
 		'Umdenken der Datenstruktur in ein vorwärtsgerichtetes Array
 		'und Rückgabe
-		ReDim v(dommiA - 1)
+		ReDim v(stufe - 1)
 
 		' Follows the predecessor links back to level 1, so v lists chain numbers in order from
 		' si1 to si2.
-		Do While dommiA > 0
-			v(dommiA - 1) = rfok(dommiA)(dommiB)
-			dommiB = rfok(dommiA)(dommiB + 1)
-			dommiA -= 1
+		Do While stufe > 0
+			v(stufe - 1) = stufen(stufe)(idx)
+			idx = stufen(stufe)(idx + 1)
+			stufe -= 1
 		Loop
 
 		Return v
@@ -535,25 +535,25 @@ Public Class StammbAusg2Pers
 	''' but pp ends the text. With p on level 3, pp on level 4 and a meeting on level 1, the text is
 	''' "&lt; on 2 &lt; on 1 &gt; on 2 &gt; on 3 &gt; pp".
 	''' </summary>
-	Public Function InnerhSippeVerkn(ByVal p As Integer, ByVal pp As Integer, ByVal doppIndex As Integer)
+	Public Function InnerhSippeVerkn(ByVal p As Integer, ByVal pp As Integer, ByVal doppIndex As Integer) As String
 		Dim ok As Boolean
 		Dim a(), b() As Integer
 		Dim ai As Integer	'Index-Var
 		Dim rs As String
 		Dim ebene As Integer
 
-		Dim maxFoot, minFoot, maxHead, minHead As Object
-		If doppIndex < 0 Then maxFoot = koord(p, 0)
-		If doppIndex < 0 Then minFoot = koord(p, 1)
+		Dim ebene1, spalte1, ebene2, spalte2 As Integer
+		If doppIndex < 0 Then ebene1 = koord(p, 0)
+		If doppIndex < 0 Then spalte1 = koord(p, 1)
 
-		If doppIndex >= 0 Then maxFoot = doppPers(doppIndex, 1)
-		If doppIndex >= 0 Then minFoot = doppPers(doppIndex, 2)
+		If doppIndex >= 0 Then ebene1 = doppPers(doppIndex, 1)
+		If doppIndex >= 0 Then spalte1 = doppPers(doppIndex, 2)
 
-		maxHead = koord(pp, 0)
-		minHead = koord(pp, 1)
-		Dim v2 As Object = koord(pp, 2)
+		ebene2 = koord(pp, 0)
+		spalte2 = koord(pp, 1)
+		Dim sippe As Integer = koord(pp, 2)
 
-		Dim maxI As Integer = Math.Max(maxFoot, maxHead)
+		Dim maxI As Integer = Math.Max(ebene1, ebene2)
 
 		ReDim a(maxI)
 		ReDim b(maxI)
@@ -563,15 +563,15 @@ Public Class StammbAusg2Pers
 		Next
 
 		'Schleife für die Suche vom oberen Ende nach unten
-		maxI = maxFoot
-		a(maxI) = minFoot
+		maxI = ebene1
+		a(maxI) = spalte1
 		Do While maxI > 0
 			ai = a(maxI)
 			maxI -= 1	'Die Ebene unterhalb 
 
 			' One level closer to 0, take the nearest occupied slot at or left of the current
 			' index. If there is none, the path stops there and the rest of a() stays -1.
-			Do While verwSchaft(maxI, ai, v2) = 0
+			Do While verwSchaft(maxI, ai, sippe) = 0
 				ai -= 1
 				If ai < 0 Then
 					Exit Do
@@ -586,13 +586,13 @@ Public Class StammbAusg2Pers
 		Loop
 
 		'Schleife für die Suche vom unteren Ende nach oben
-		maxI = maxHead
-		b(maxI) = minHead
+		maxI = ebene2
+		b(maxI) = spalte2
 		Do While maxI > 0
 			ai = b(maxI)
 			maxI -= 1	'Die Ebene unterhalb überprüfen
 
-			Do While verwSchaft(maxI, ai, v2) = 0
+			Do While verwSchaft(maxI, ai, sippe) = 0
 				ai -= 1
 				If ai < 0 Then
 					Exit Do
@@ -608,7 +608,7 @@ Public Class StammbAusg2Pers
 
 
 		'Probieren eines Matches bei beiden
-		maxI = Math.Max(maxFoot, maxHead)
+		maxI = Math.Max(ebene1, ebene2)
 
 		Do While maxI >= 0 AndAlso a(maxI) <> b(maxI)
 			maxI -= 1
@@ -623,9 +623,9 @@ Public Class StammbAusg2Pers
 
 		'Aufbauen des Textes
 		ok = True	 'erstmal keine Person anfügen
-		For ebene = maxFoot To maxI Step -1
+		For ebene = ebene1 To maxI Step -1
 			ai = a(ebene)
-			p = verwSchaft(ebene, ai, v2)	 'z.B. Vater
+			p = verwSchaft(ebene, ai, sippe)	 'z.B. Vater
 
 			If Not ok Then
 				rs &= PersonInTextform(p)
@@ -644,9 +644,9 @@ Public Class StammbAusg2Pers
 		' After the For, ebene is maxI - 1, so +2 starts the descent one level below the meeting
 		' person. That person was already written on the way up.
 		ebene += 2
-		Do While ebene <= maxHead
+		Do While ebene <= ebene2
 			ai = b(ebene)
-			p = verwSchaft(ebene, ai, v2)
+			p = verwSchaft(ebene, ai, sippe)
 
 			rs &= " > "
 			If Not ok Then rs &= PersonInTextform(p)
