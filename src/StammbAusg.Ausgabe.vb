@@ -276,7 +276,7 @@ Partial Public Class StammbAusg
         FileOpen(1, tbRtfDatei.Text, OpenMode.Output)
 
         Dim a As Integer  ' a Seitenindex
-        Dim abschnit, abschnieinde As Integer
+        Dim abschnit, zeilLaenge As Integer
         Dim fangende As Integer
         ' sind oeffnende und schliessende Indices zur Teilung der Abschnitte -
         ' hier maximal: der letzte Abschnitt
@@ -287,7 +287,7 @@ Partial Public Class StammbAusg
         ' schon nach Words erfolgt sind, hier aber nach Zeichen die Teilung 
         ' geschieht 
         ' d ist der index im einzelnen Abschnitt, bei dem gefangen werden soll
-        Dim d, dende, tbis As Integer
+        Dim d, teilAnf, teilLaenge As Integer
         Dim zeilenzahl As Integer
 
         ' farbige Kopfzeile
@@ -331,20 +331,20 @@ Partial Public Class StammbAusg
                     ' letzten Teilstuecks
                     ' bei d zaehlt das zu untersuchende Zeichen vom Anfang
                     ausgstr = ausgZeilen(d)
-                    abschnieinde = ausgstr.Length
+                    zeilLaenge = ausgstr.Length
                     ' Each line is cut into slices of zeilenlaenge characters. Example: line
                     ' length 200, zeilenlaenge 80, slice 2 starts at 160 and takes the remaining
                     ' 40 characters.
-                    dende = abschnit * zeilenlaenge
-                    tbis = zeilenlaenge
-                    If abschnieinde >= dende Then ' Spezialfall:
+                    teilAnf = abschnit * zeilenlaenge
+                    teilLaenge = zeilenlaenge
+                    If zeilLaenge >= teilAnf Then ' Spezialfall:
                         ' fangende ist erreicht
 
-                        If tbis > abschnieinde - dende Then
-                            tbis = abschnieinde - dende
+                        If teilLaenge > zeilLaenge - teilAnf Then
+                            teilLaenge = zeilLaenge - teilAnf
 
                         End If
-                        ausgstr = ausgstr.Substring(dende, tbis)
+                        ausgstr = ausgstr.Substring(teilAnf, teilLaenge)
                     Else
                         ' A line too short for this slice still gets an empty paragraph, so rows
                         ' stay aligned across slices.
@@ -421,10 +421,7 @@ Partial Public Class StammbAusg
         ' Closes the group opened by "{\rtf1".
         Print(1, "}")
 
-        ' FileClose takes an array of file numbers; this closes number 1.
-        Dim datei(0) As Integer
-        datei(0) = 1
-        FileClose(datei)
+        FileClose(1)
     End Sub
 #End Region
 
