@@ -276,7 +276,7 @@ Partial Public Class StammbAusg
         FileOpen(1, tbRtfDatei.Text, OpenMode.Output)
 
         Dim a As Integer  ' a Seitenindex
-        Dim abschnit, zeilLaenge As Integer
+        Dim abschnit, textLaenge As Integer
         Dim fangende As Integer
         ' sind oeffnende und schliessende Indices zur Teilung der Abschnitte -
         ' hier maximal: der letzte Abschnitt
@@ -331,17 +331,17 @@ Partial Public Class StammbAusg
                     ' letzten Teilstuecks
                     ' bei d zaehlt das zu untersuchende Zeichen vom Anfang
                     ausgstr = ausgZeilen(d)
-                    zeilLaenge = ausgstr.Length
+                    textLaenge = ausgstr.Length
                     ' Each line is cut into slices of zeilenlaenge characters. Example: line
                     ' length 200, zeilenlaenge 80, slice 2 starts at 160 and takes the remaining
                     ' 40 characters.
                     teilAnf = abschnit * zeilenlaenge
                     teilLaenge = zeilenlaenge
-                    If zeilLaenge >= teilAnf Then ' Spezialfall:
+                    If textLaenge >= teilAnf Then ' Spezialfall:
                         ' fangende ist erreicht
 
-                        If teilLaenge > zeilLaenge - teilAnf Then
-                            teilLaenge = zeilLaenge - teilAnf
+                        If teilLaenge > textLaenge - teilAnf Then
+                            teilLaenge = textLaenge - teilAnf
 
                         End If
                         ausgstr = ausgstr.Substring(teilAnf, teilLaenge)
