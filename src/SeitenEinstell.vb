@@ -46,7 +46,7 @@ Public Class SeitenEinstell
     End Sub
 
     Private Sub upRandVert_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles upRandVert.ValueChanged
-        Dim TestFeedbackStammb, TestFeedbackZubeh As Decimal
+        Dim anzZeichen, zeichenMass As Decimal
         Dim grafObj As Graphics
         Dim stringSize As SizeF
         Dim seitH, seitW As Integer
@@ -74,10 +74,10 @@ Public Class SeitenEinstell
         ' Bounds is in hundredths of an inch. 4 per mm approximates 3.94. For example, an A4
         ' height of 1169 minus 4 × 10 leaves 1129, which gives 56 lines at a height of 20.
         seitH = seitH - 4 * upRandVert.Value
-        TestFeedbackZubeh = stringSize.Height
-        TestFeedbackStammb = CDec(seitH) / TestFeedbackZubeh
+        zeichenMass = stringSize.Height
+        anzZeichen = CDec(seitH) / zeichenMass
         ' Floor keeps only complete lines.
-        seitH = Math.Floor(CDbl(TestFeedbackStammb))
+        seitH = Math.Floor(CDbl(anzZeichen))
         tbSLaenge.Text = seitH.ToString
         ' Assigning a value outside the NumericUpDown range throws, so the button is disabled
         ' instead.
@@ -88,9 +88,9 @@ Public Class SeitenEinstell
         'Zeilenlänge:
         seitW = PrintDocument1.DefaultPageSettings.Bounds.Width
         seitW = seitW - 4 * upRandHori.Value
-        TestFeedbackZubeh = stringSize.Width
-        TestFeedbackStammb = CDec(seitW) / TestFeedbackZubeh
-        seitW = Math.Floor(CDbl(TestFeedbackStammb))
+        zeichenMass = stringSize.Width
+        anzZeichen = CDec(seitW) / zeichenMass
+        seitW = Math.Floor(CDbl(anzZeichen))
         tbZLaenge.Text = seitW.ToString
         If CDec(seitW) < upZLaenge.Minimum Then btnUebern.Enabled = False
         If CDec(seitW) > upZLaenge.Maximum Then btnUebern.Enabled = False
