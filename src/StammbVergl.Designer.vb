@@ -112,7 +112,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.Label2.Location = New System.Drawing.Point(312, 16)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(46, 16)
-        Me.Label2.TabIndex = besbreit
+        Me.Label2.TabIndex = 17
         Me.Label2.Text = "2. Datei:"
         '
         'btnSpeichern
@@ -216,7 +216,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.tbAnzZP.Location = New System.Drawing.Point(192, 80)
         Me.tbAnzZP.Name = "tbAnzZP"
         Me.tbAnzZP.ReadOnly = True
-        Me.tbAnzZP.Size = New System.Drawing.Size(ausbreit, 20)
+        Me.tbAnzZP.Size = New System.Drawing.Size(40, 20)
         Me.tbAnzZP.TabIndex = 19
         Me.tbAnzZP.TabStop = False
         Me.tbAnzZP.Text = "0"
@@ -226,7 +226,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.tbAnzP1.Location = New System.Drawing.Point(176, 416)
         Me.tbAnzP1.Name = "tbAnzP1"
         Me.tbAnzP1.ReadOnly = True
-        Me.tbAnzP1.Size = New System.Drawing.Size(ausbreit, 20)
+        Me.tbAnzP1.Size = New System.Drawing.Size(40, 20)
         Me.tbAnzP1.TabIndex = 26
         Me.tbAnzP1.TabStop = False
         Me.tbAnzP1.Text = "0"
@@ -236,7 +236,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.tbAnzP2.Location = New System.Drawing.Point(480, 416)
         Me.tbAnzP2.Name = "tbAnzP2"
         Me.tbAnzP2.ReadOnly = True
-        Me.tbAnzP2.Size = New System.Drawing.Size(ausbreit, 20)
+        Me.tbAnzP2.Size = New System.Drawing.Size(40, 20)
         Me.tbAnzP2.TabIndex = 28
         Me.tbAnzP2.TabStop = False
         Me.tbAnzP2.Text = "0"
@@ -281,7 +281,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.tbAnzF1.Location = New System.Drawing.Point(176, 440)
         Me.tbAnzF1.Name = "tbAnzF1"
         Me.tbAnzF1.ReadOnly = True
-        Me.tbAnzF1.Size = New System.Drawing.Size(ausbreit, 20)
+        Me.tbAnzF1.Size = New System.Drawing.Size(40, 20)
         Me.tbAnzF1.TabIndex = 30
         Me.tbAnzF1.TabStop = False
         Me.tbAnzF1.Text = "0"
@@ -291,7 +291,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.tbAnzF2.Location = New System.Drawing.Point(480, 440)
         Me.tbAnzF2.Name = "tbAnzF2"
         Me.tbAnzF2.ReadOnly = True
-        Me.tbAnzF2.Size = New System.Drawing.Size(ausbreit, 20)
+        Me.tbAnzF2.Size = New System.Drawing.Size(40, 20)
         Me.tbAnzF2.TabIndex = 32
         Me.tbAnzF2.TabStop = False
         Me.tbAnzF2.Text = "0"
@@ -310,7 +310,7 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
         Me.tbAnzZF.Location = New System.Drawing.Point(192, 108)
         Me.tbAnzZF.Name = "tbAnzZF"
         Me.tbAnzZF.ReadOnly = True
-        Me.tbAnzZF.Size = New System.Drawing.Size(ausbreit, 20)
+        Me.tbAnzZF.Size = New System.Drawing.Size(40, 20)
         Me.tbAnzZF.TabIndex = 22
         Me.tbAnzZF.TabStop = False
         Me.tbAnzZF.Text = "0"

@@ -221,7 +221,7 @@ Partial Public Class StammbVergl : Inherits Form
                 If zeile.StartsWith("2 SURN ") Then bekannt = True
                 If zeile.StartsWith("2 GIVN ") Then bekannt = True
                 If zeile.StartsWith("1 NAME VARIATION ") Then
-                    AktA(bekannt, persd.variname, zeile, besbreit, lesmodus)
+                    AktA(bekannt, persd.variname, zeile, 17, lesmodus)
                 ElseIf zeile.StartsWith("1 NAME marr. ") Then
                     AktA(bekannt, persd.marrname, zeile, 13, lesmodus)
                 ElseIf zeile.StartsWith("1 NAME a.k.a. ") Then
