@@ -47,12 +47,12 @@ Partial Public Class EheHochz
     Private Sub EheHochz_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         radKeine.Checked = True
 
-        ' Fortschrittsanzeige
+        ' Hinweis
         Dim lab As Label = New Label()
-        Dim Text As String = "Diese Funktion diente nur zur einmaligen "
-        Text &= "Verwendung, um in einer Datei die "
-        Text &= "Eheschließungsdaten einheitlich darzustellen"
-        lab.Text = Text
+        Dim hinweis As String = "Diese Funktion diente nur zur einmaligen "
+        hinweis &= "Verwendung, um in einer Datei die "
+        hinweis &= "Eheschließungsdaten einheitlich darzustellen"
+        lab.Text = hinweis
         lab.BackColor = Color.LightYellow
         lab.BorderStyle = BorderStyle.FixedSingle
         lab.Font = New Font("Arial", 16)
@@ -66,15 +66,15 @@ Partial Public Class EheHochz
         ' The notice is painted now rather than after Load returns.
         Application.DoEvents()
 
-        LabelFortschr = lab
+        LabelHinweis = lab
 
         ' Timer1 has an Interval of 5000, so the notice stays for five seconds.
         Timer1.Start()
     End Sub
 
-    Private LabelFortschr As Label
+    Private LabelHinweis As Label
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Me.Controls.Remove(LabelFortschr)
+        Me.Controls.Remove(LabelHinweis)
         ' Stopping here makes the removal happen only once.
         Timer1.Stop()
     End Sub
