@@ -585,18 +585,18 @@ Partial Public Class StammbVergl : Inherits System.Windows.Forms.Form
     ausg = ausg.PadRight(laepers + laevor)
 
     i = fam.part2
-    Dim ihr1 As String = ""
+    Dim ausg2 As String = ""
     If i > 0 Then
       pers = personen1(i)
-      ihr1 = ihr1 & pers.persname
-      ihr1 = ihr1.PadRight(laepers)
-      ihr1 = ihr1 & pers.vorname
+      ausg2 = ausg2 & pers.persname
+      ausg2 = ausg2.PadRight(laepers)
+      ausg2 = ausg2 & pers.vorname
     Else
-      ihr1 = ""
+      ausg2 = ""
     End If
-    ihr1 = ihr1.PadRight(laepers + laevor)
+    ausg2 = ausg2.PadRight(laepers + laevor)
 
-    PrintLine(1, ausg & " oo " & ihr1)
+    PrintLine(1, ausg & " oo " & ausg2)
     AusgKinderE(fam, personen1)
     d1 = New datStru(personen1(0), fam)
     ' Same for families: the family is compared with familien1(0), and the person part is

@@ -970,7 +970,7 @@ Partial Public Class StammbVergl
         Dim puf2 As familie
         Dim unt() As String
         Dim i1 As Integer
-        Dim unterschKinder As Boolean
+        Dim kinderGleich As Boolean
 
         'Zusatzdaten löschen, falls zu vergleichen nur ein Standesamt:
         If PruefEheHzt(f1, f2) Then
@@ -982,7 +982,7 @@ Partial Public Class StammbVergl
 
         '--------------------------------------------------------
         'Kinder vergleichen und merken:
-        unterschKinder = SindGleichKi(f1.kinder, f1.mrel, f1.frel, f2.kinder, f2.mrel, f2.frel)
+        kinderGleich = SindGleichKi(f1.kinder, f1.mrel, f1.frel, f2.kinder, f2.mrel, f2.frel)
         'Kinder in den Puffer-Familiensätzen löschen, weil eigene Behandlung:
         puf1 = f1
         puf2 = f2
@@ -999,14 +999,13 @@ Partial Public Class StammbVergl
         tds1 = New datStru(New person(), puf1)
         tds2 = New datStru(New person(), puf2)
 
-        ' unterschKinder holds the SindGleichKi result, so True means the children agree.
-        If tds1.SindGleich(tds2) And unterschKinder = True Then
+        If tds1.SindGleich(tds2) And kinderGleich = True Then
             Exit Sub
         End If
 
         'Unterschiede finden und ausgeben:
         Call AusgFami(f1, f2)
-        If unterschKinder = False Then
+        If kinderGleich = False Then
             Call AusgKinderB(f1, f2)
         End If
         unt = tds1.Unterschiede(tds2)
