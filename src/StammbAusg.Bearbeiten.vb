@@ -608,7 +608,7 @@ Partial Public Class StammbAusg
         Dim han2 As Integer
         Dim han3 As Integer
         Dim ohneFamRet, mitFamRet As String
-        Dim famFehler As Boolean
+        Dim gefunden As Boolean
         Dim dim2, ind1, ind2 As Integer
         For a = 0 To dim1
             For ind2 = a + 1 To dim1
@@ -636,13 +636,13 @@ Partial Public Class StammbAusg
             ' them.
             han1 = Min(familien(ind1, 0), familien(ind1, 1))
             han2 = Max(familien(ind1, 0), familien(ind1, 1))
-            famFehler = False
+            gefunden = False
             For a = 0 To dim1
                 If partSchaft(a, 0) = han1 And partSchaft(a, 1) = han2 Then
-                    famFehler = True
+                    gefunden = True
                 End If
             Next
-            If famFehler = False Then
+            If gefunden = False Then
                 ohneFamRet = ""
                 mitFamRet = ""
                 If han1 > 0 Then ohneFamRet = prs(han1).vorname & " " & prs(han1).famname
