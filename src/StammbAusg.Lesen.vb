@@ -574,7 +574,7 @@ Partial Public Class StammbAusg
         Dim anzKind As Integer
         Dim famx As Integer
         Dim indi As Integer
-        Dim famFehler As Integer
+        Dim persNr As Integer
         Dim gefunden As Boolean
         Dim pnr As Integer
 
@@ -586,8 +586,8 @@ Partial Public Class StammbAusg
         For pers1 = 0 To anzPers
             For pers2 = pers1 + 1 To anzPers
                 If prs(pers1).indi = prs(pers2).indi Then
-                    famFehler = prs(pers1).indi
-                    fehlertext = "Person-Nr " & famFehler & " ist doppelt definiert"
+                    persNr = prs(pers1).indi
+                    fehlertext = "Person-Nr " & persNr & " ist doppelt definiert"
                     Exit Function
                 End If
             Next pers2
@@ -600,15 +600,15 @@ Partial Public Class StammbAusg
         ' ------------------------------------------------------------------
         For famx = 0 To anzFam
             For kind = 0 To anzKind
-                famFehler = familien(famx, kind)
-                If famFehler <> 0 Then
-                    fehlertext = "falsche Person-Nr " & famFehler & " kommt in einer Familie vor"
+                persNr = familien(famx, kind)
+                If persNr <> 0 Then
+                    fehlertext = "falsche Person-Nr " & persNr & " kommt in einer Familie vor"
 
                     gefunden = False
                     ' Exit For leaves pnr on the matching entry, and that index is then written
                     ' into familien.
                     For pnr = 0 To anzPers
-                        If prs(pnr).indi = famFehler Then
+                        If prs(pnr).indi = persNr Then
                             gefunden = True
                             Exit For
                         End If
@@ -617,7 +617,7 @@ Partial Public Class StammbAusg
                         Exit Function
                     End If
 
-                    fehlertext = "Name der Person " & famFehler & " ist unvollständig"
+                    fehlertext = "Name der Person " & persNr & " ist unvollständig"
                     ' A person without any NAME line still has Nothing here.
                     If prs(pnr).famname = Nothing Then Exit Function
                     If prs(pnr).vorname = Nothing Then Exit Function
@@ -633,8 +633,8 @@ Partial Public Class StammbAusg
             ' actually found.
             For kind = 0 To anzKind
                 pers1 = familien(famx, kind)
-                famFehler = prs(pers1).indi
-                fehlertext = "Person " & famFehler & " kommt doppelt in einer Familie vor"
+                persNr = prs(pers1).indi
+                fehlertext = "Person " & persNr & " kommt doppelt in einer Familie vor"
 
                 If pers1 <> 0 Then
                     For kind1 = kind + 1 To anzKind
@@ -662,15 +662,15 @@ Partial Public Class StammbAusg
             ' husband in any family, including the same one, is rejected.
             For famx2 = 0 To anzFam
                 pers1 = familien(famx1, 1)
-                famFehler = prs(pers1).indi
-                fehlertext = "widersprüchliche Partnerschaften bei Person " & famFehler
+                persNr = prs(pers1).indi
+                fehlertext = "widersprüchliche Partnerschaften bei Person " & persNr
                 If (pers1 <> 0) And (pers1 = familien(famx2, 0)) Then
                     Exit Function
                 End If
 
                 pers1 = familien(famx1, 0)
-                famFehler = prs(pers1).indi
-                fehlertext = "widersprüchliche Partnerschaften bei Person " & famFehler
+                persNr = prs(pers1).indi
+                fehlertext = "widersprüchliche Partnerschaften bei Person " & persNr
                 If (pers1 <> 0) And (pers1 = familien(famx2, 1)) Then
                     Exit Function
                 End If
@@ -685,8 +685,8 @@ Partial Public Class StammbAusg
         For famx1 = 0 To anzFam
             For kind = 2 To anzKind
                 pers1 = familien(famx1, kind)
-                famFehler = prs(pers1).indi
-                fehlertext = "Person " & famFehler & " kommt als Kind in mehreren Familien vor"
+                persNr = prs(pers1).indi
+                fehlertext = "Person " & persNr & " kommt als Kind in mehreren Familien vor"
 
                 ' Only later families are searched, because repeats within one family were already
                 ' caught by the duplicate check above.
@@ -714,11 +714,11 @@ Partial Public Class StammbAusg
                             ' Several families with the same single partner pass.
                             If (familien(famx1, 0) > 0) And (familien(famx1, 1) > 0) Then
                                 indi = familien(famx2, 0)
-                                famFehler = prs(indi).indi
-                                fehlertext = "identische Partnerschaft, Pers. " & famFehler
+                                persNr = prs(indi).indi
+                                fehlertext = "identische Partnerschaft, Pers. " & persNr
                                 indi = familien(famx2, 1)
-                                famFehler = prs(indi).indi
-                                fehlertext = fehlertext & " / " & famFehler
+                                persNr = prs(indi).indi
+                                fehlertext = fehlertext & " / " & persNr
                                 Exit Function
                             End If
                         End If
